@@ -1,0 +1,160 @@
+Imports MTV3D65
+Imports System.Math
+Imports System.Array
+Imports System.Windows.Forms
+Imports System.Drawing
+Imports Microsoft.Win32
+Imports System.Management
+Imports System.Runtime.InteropServices
+
+
+Public Module NativeMethods
+
+    ''' <summary>
+    ''' Without Auto, Strings marshal as ANSI to match the A entry point. VB Long is 64-bit,
+    ''' matching the byte counts written back.
+    ''' </summary>
+    Private Declare Function GetDiskFreeSpaceExA Lib "kernel32" (ByVal drv As String, ByRef UserFree As Long, ByRef disk As Long, ByRef freektotal As Long) As Long
+
+
+    Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
+
+    ''' <summary>
+    ''' Auto binds to SendMessageW on Unicode Windows and sends strings as Unicode.
+    ''' </summary>
+    Public Declare Auto Function SendMessage Lib "user32.dll" Alias "SendMessage" (ByVal Hwnd As IntPtr, ByVal wMsg As UInt32, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
+    Public Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+    ''' <summary>
+    ''' The returned icon handle belongs to the caller and is released with DestroyIcon.
+    ''' </summary>
+    Public Declare Function ExtractIcon Lib "shell32.dll" Alias "ExtractIconA" (ByVal hInst As IntPtr, ByVal lpszExeFileName As String, ByVal nIconIndex As Integer) As IntPtr
+
+    Private _Hwnd As IntPtr
+    Public HardwareKey As String
+    Public DiskFreeBytes As Long
+    Public ProbeText As String
+    Public ElapsedSeconds As Double
+    Public LastPath As String
+    Public LastMessage As String
+    Public StatusText As String
+    Public ResultText As String
+
+
+#Region "Windows 7 Taskbar Progress, Overlay icon and updated tumbnail preview"
+    ''' <summary>
+    ''' Module members are implicitly Shared, which DllImport requires.
+    ''' </summary>
+    <DllImport("user32.dll")>
+    Private Function GetSystemMenu(ByVal hWnd As IntPtr, ByVal bRevert As Boolean) As IntPtr
+    End Function
+
+    <DllImport("user32.dll")>
+    Private Function EnableMenuItem(ByVal hMenu As IntPtr, ByVal uIDEnableItem As Integer, ByVal uEnable As Integer) As Integer
+    End Function
+
+    <DllImport("user32.Dll")>
+    Public Function GetMenuItemCount(ByVal hMenu As IntPtr) As Integer
+    End Function
+#End Region
+
+End Module
+
+Public NotInheritable Class CpuFeatures
+    Private Declare Function IsProcessorFeaturePresent Lib "Kernel32.dll" (ByVal ProcessorFeature As Integer) As Boolean
+End Class
+
+Public NotInheritable Class HardwareId
+    ''' <summary>
+    ''' An empty value means the ID has not been computed yet.
+    ''' </summary>
+    Private Shared _comID As String = String.Empty ' Deklaruje a inicializuje string "_comID". - Declares and inicializes string "_comID".
+
+    ' Public zpřístupní ComID
+    Public Shared Function ComputeId() As String
+        ' Computed once per process and reused. The input order is processor, then baseboard, then
+        ' video, and changing that order changes every ID.
+        If String.IsNullOrEmpty(_comID) Then
+            ' pokud není načten, načte ComID
+            _comID = MD5(GetProcessorID() + GetBaseBoardID() + GetVideoControllerID())
+        End If
+        Return _comID
+    End Function
+
+    ''' <summary>
+    ''' Returns the result property of the first instance whose condition property equals the
+    ''' looked-up value. If that read fails, the result stays empty so a later match can fill it.
+    ''' </summary>
+    Private Shared Function queryCOM(ByVal managementName As String, ByVal resultPropertyManagementName As String, ByVal conditionPropertyManagementName As String) As String
+        Dim result As String = String.Empty
+        Dim moClass As New ManagementClass(managementName)
+        Dim moCollection As ManagementObjectCollection = moClass.GetInstances()
+        For Each oMo As ManagementObject In moCollection
+            If oMo(conditionPropertyManagementName).ToString() = StringLookup.GetString(-2120322505) AndAlso result = String.Empty Then
+                Try
+                    result = oMo(resultPropertyManagementName).ToString()
+                Catch
+                End Try
+            End If
+        Next
+        Return result
+    End Function
+    ''' <summary>
+    ''' Returns the first readable value across all instances, or empty if none can be read.
+    ''' </summary>
+    Private Shared Function queryCOM(ByVal managementName As String, ByVal resultPropertyManagementName As String) As String
+        Dim result As String = String.Empty
+        Dim moClass As New ManagementClass(managementName)
+        Dim moCollection As ManagementObjectCollection = moClass.GetInstances()
+        For Each oMo As ManagementObject In moCollection
+            If result = String.Empty Then
+                Try
+                    result = oMo(resultPropertyManagementName).ToString()
+                Catch
+                End Try
+            End If
+        Next
+        Return result
+    End Function
+
+    ' D.1. Get CPU Info 
+    ' -------------------------------------------------------------------------------------------------
+    ' Get and combine Processor Information to one string
+    ' returns String Processor Information
+    Private Shared Function GetProcessorID() As String
+        ' VB array bounds are inclusive, so this holds six entries, 0 to 5.
+        Dim values(5) As String
+        values(0) = queryCOM(StringLookup.GetString(-2120322518), StringLookup.GetString(-2120322533))
+        values(1) = queryCOM(StringLookup.GetString(-2120322518), StringLookup.GetString(-2120322554))
+        values(2) = queryCOM(StringLookup.GetString(-2120322518), StringLookup.GetString(-2120322066))
+        values(3) = queryCOM(StringLookup.GetString(-2120322518), StringLookup.GetString(-2120322089))
+        values(4) = queryCOM(StringLookup.GetString(-2120322518), StringLookup.GetString(-2120322110))
+
+        values(5) = queryCOM(StringLookup.GetString(-2120322518), StringLookup.GetString(-2120322128))
+
+        ' There are no separators, so values that differ only in where they split give the same
+        ' string.
+        Return String.Concat(values)
+    End Function
+
+    ' -------------------------------------------------------------------------------------------------
+    ' Get and combine BaseBoard Information to one string
+    ' returns String BaseBoard Information
+    Private Shared Function GetBaseBoardID() As String
+        Dim result As String
+
+        ' Four baseboard properties, joined in a fixed order with no separator.
+        result = String.Concat(queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322164)), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322533)), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120334441) _
+        ), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322089)))
+
+        Return result
+    End Function
+
+    ' -------------------------------------------------------------------------------------------------
+    ' Get and combine VideoController Information to one string
+    ' returns String VideoController String
+    Private Shared Function GetVideoControllerID() As String
+        ' Uses the conditional overload, so only a matching adapter contributes to the ID.
+        Return queryCOM(StringLookup.GetString(-2120322176), StringLookup.GetString(-2120322216), StringLookup.GetString(-2120322231))
+    End Function
+
+End Class

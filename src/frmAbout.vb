@@ -1,0 +1,22 @@
+Partial Public Class frmAbout
+	
+	Sub BtnOkClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
+		Me.Hide()
+	End Sub
+	
+	Sub FrmAboutLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+		' The version text replaces the resource text of lblAllTrademark, not lblVersion.
+		lblAllTrademark.Text = "Version " & Application.ProductVersion
+	End Sub
+    Sub LinkNBLinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkNB.LinkClicked
+        Try
+            ' Any launch failure is swallowed, so the click then does nothing.
+            Process.Start("http://www.Obbenex.example")
+        Catch : End Try
+    End Sub
+    Sub LinkNTNLinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkNTN.LinkClicked
+        Try
+            Process.Start("http://www.Obbenex.example")
+        Catch : End Try
+	End Sub
+End Class
