@@ -119,13 +119,13 @@ Module BenchmarkRunner
             ' 512000 and a result of 100 give sqrt(500 × 0.3 × 10) ≈ 38.7, rounded to 39.
             DiskScore(RunIndex) = System.Math.Round(System.Math.Pow(NativeMethods.getHDDSize(Left(Environment.SystemDirectory, 3)) / 1024 * 0.3 * (DiskTicks(RunIndex) * 0.1), 0.5), 0)
 
-            ' Log is the natural logarithm. An ElapsedSeconds of 0 gives negative infinity, and a
-            ' negative value gives NaN. Below the threshold, 1000 seconds and a compression result
-            ' of 4000 give -103 + 25 × 6.908 + 20 ≈ 89.7, rounded to 90.
-            If NativeMethods.ElapsedSeconds < 2500 Then
-                MemoryScore(RunIndex) = System.Math.Round(-103.0 + 25.0 * System.Math.Log(NativeMethods.ElapsedSeconds) + CompressionTicks(RunIndex) / 200, 0)
+            ' Log is the natural logarithm of the RAM size in MB that MainFormLoad keeps. Below the
+            ' threshold, 1000 MB and a RAM transfer result of 4000 give -103 + 25 × 6.908 + 20 ≈ 89.7,
+            ' rounded to 90.
+            If BuildInfo.RamSize < 2500 Then
+                MemoryScore(RunIndex) = System.Math.Round(-103.0 + 25.0 * System.Math.Log(BuildInfo.RamSize) + CompressionTicks(RunIndex) / 200, 0)
             Else
-                MemoryScore(RunIndex) = System.Math.Round(-405.0 + 60.0 * System.Math.Log(NativeMethods.ElapsedSeconds) + CompressionTicks(RunIndex) / 200, 0)
+                MemoryScore(RunIndex) = System.Math.Round(-405.0 + 60.0 * System.Math.Log(BuildInfo.RamSize) + CompressionTicks(RunIndex) / 200, 0)
             End If
 
             TotalScore(RunIndex) = CpuScore(RunIndex) + GraphicsScore(RunIndex) + DiskScore(RunIndex) + MemoryScore(RunIndex)

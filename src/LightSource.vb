@@ -18,5 +18,28 @@ Public NotInheritable Class LightSource
         name = _name
     End Sub
 
+    ' Colour of the light
+    Public Sub SetValues(ByVal r As Single, ByVal g As Single, ByVal b As Single)
+        _color = New MTV3D65.TV_COLOR(r, g, b, 1.0F)
+    End Sub
+
+    ' Brightness of the highlight
+    Public Sub SetValues(ByVal level As Single)
+        currentlight.specular = New MTV3D65.TV_COLOR(level, level, level, 1.0F)
+    End Sub
+
+    ' Creates the light in the engine with the values set so far
+    Public Sub SetValues()
+        globalId = pTVE.CreateLight(currentlight, name)
+        Apply()
+    End Sub
+
+    ' Passes the colour and direction on to the engine's light
+    Public Sub Apply()
+        currentlight.diffuse = _color
+        pTVMathL.TVVec3Normalize(currentlight.direction, Position)
+        pTVE.SetLight(globalId, currentlight)
+    End Sub
+
 
 End Class

@@ -40,6 +40,34 @@ Public Module NativeMethods
     Public ResultText As String
 
 
+    Private Declare Function DwmIsCompositionEnabled Lib "dwmapi.dll" (ByRef enabled As Boolean) As Integer
+
+    ''' <summary>
+    ''' The size of the drive holding the path, in MB. The free bytes left to this user are kept in
+    ''' DiskFreeBytes.
+    ''' </summary>
+    Public Function getHDDSize(ByVal drive As String) As Long
+        Dim total, totalFree As Long
+        GetDiskFreeSpaceExA(drive, DiskFreeBytes, total, totalFree)
+        Return total \ 1048576
+    End Function
+
+    Public Function IsCompositionEnabled() As Boolean
+        Dim enabled As Boolean
+        DwmIsCompositionEnabled(enabled)
+        Return enabled
+    End Function
+
+    Public Sub disableControls(ByVal disable As Boolean, ByVal form As Form)
+        For Each item As Control In form.Controls
+            item.Enabled = Not disable
+        Next
+    End Sub
+
+    Public Sub UnhandledExceptionHandler(ByVal sender As Object, ByVal e As UnhandledExceptionEventArgs)
+        MessageBox.Show(e.ExceptionObject.ToString(), AppInfo.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Sub
+
 #Region "Windows 7 Taskbar Progress, Overlay icon and updated tumbnail preview"
     ''' <summary>
     ''' Module members are implicitly Shared, which DllImport requires.
@@ -61,6 +89,14 @@ End Module
 
 Public NotInheritable Class CpuFeatures
     Private Declare Function IsProcessorFeaturePresent Lib "Kernel32.dll" (ByVal ProcessorFeature As Integer) As Boolean
+
+    Public Function DirectX(ByVal feature As Integer) As Boolean
+        Return IsProcessorFeaturePresent(feature)
+    End Function
+End Class
+
+Public NotInheritable Class DesktopCompositor
+    Public Declare Function DwmEnableComposition Lib "dwmapi.dll" (ByVal enable As Boolean) As Integer
 End Class
 
 Public NotInheritable Class HardwareId
@@ -114,6 +150,15 @@ Public NotInheritable Class HardwareId
             End If
         Next
         Return result
+    End Function
+
+    ''' <summary>
+    ''' The MD5 hash of the text's UTF-8 bytes, as upper-case hex. Nothing hashes as the empty text.
+    ''' </summary>
+    Public Shared Function MD5(ByVal text As String) As String
+        Using hasher As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
+            Return BitConverter.ToString(hasher.ComputeHash(System.Text.Encoding.UTF8.GetBytes(text & ""))).Replace("-", "")
+        End Using
     End Function
 
     ' D.1. Get CPU Info 

@@ -249,6 +249,43 @@ Partial Public Class frmGfx
     Pre3d()
     Load3d(indiv)
   End Sub
+
+  ''' <summary>
+  ''' Starts the engine on this form at the given size, or on the whole screen, creates the engine
+  ''' parts that the scene uses and sets the scene's starting values.
+  ''' </summary>
+  Public Sub Graphics3d(ByVal h As Integer, ByVal w As Integer, ByVal full As Boolean, ByVal aa As Integer)
+    AddHandler Me.Shown, AddressOf myShown
+    AddHandler Me.FormClosing, AddressOf myClosing
+    If full Then
+      Me.Bounds = Screen.PrimaryScreen.Bounds
+    Else
+      Me.ClientSize = New Size(w, h)
+    End If
+    engine.Init3DWindowed(Me.Handle, aa)
+    screenSize = New MTV3D65.TV_2DVECTOR(Me.ClientSize.Width, Me.ClientSize.Height)
+    scene = New MTV3D65.TVScene
+    globals = New MTV3D65.TVGlobals
+    atmosphere = New MTV3D65.TVAtmosphere
+    light = New MTV3D65.TVLightEngine
+    textureFactory = New MTV3D65.TVTextureFactory
+    materialFactory = New MTV3D65.TVMaterialFactory
+    maths = New MTV3D65.TVMathLibrary
+    screenText = New MTV3D65.TVScreen2DText
+    screen2D = New MTV3D65.TVScreen2DImmediate
+    camera = New MTV3D65.TVCamera
+    ' The sky starts in the morning of the current day; at 3000 times speed the run sees the sun rise.
+    skyDate = Date.Today.AddHours(6)
+    turbidity = 2.0F
+    timeFactor = 0.001
+    windDirection = New MTV3D65.TV_2DVECTOR(1.0F, 0.5F)
+    cloudParam1 = New MTV3D65.TV_2DVECTOR(0.5F, 0.5F)
+    cloudParam2 = New MTV3D65.TV_2DVECTOR(1.0F, 0.2F)
+    nightCloudColor = New MTV3D65.TV_3DVECTOR(0.05F, 0.05F, 0.1F)
+    duskCloudColor = New MTV3D65.TV_3DVECTOR(0.9F, 0.5F, 0.3F)
+    ' The water lies at height 110, the height of the water meshes' floor grids.
+    waterPlane = New MTV3D65.TV_PLANE(New MTV3D65.TV_3DVECTOR(0.0F, 1.0F, 0.0F), -110.0F)
+  End Sub
 #End Region
 
 #Region "Pre3d"

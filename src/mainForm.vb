@@ -53,7 +53,7 @@ Partial Public Class MainForm
     End Sub
 
     Sub AboutNovaBenchToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles aboutNovaBenchToolStripMenuItem.Click
-        frmNovaBenchAbout.ShowDialog()
+        frmAbout.ShowDialog()
     End Sub
 
     Private Sub MainFormFormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
@@ -716,7 +716,7 @@ Partial Public Class MainForm
         If Not folderBt.SelectedPath = String.Empty Then
             BenchmarkRunner.IsCancelled = False
             Call BenchmarkRunner.BeginTest()
-            BuildInfo.dirname = folderBt.SelectedPath & StringLookup.GetText(-2120331724)
+            NativeMethods.ResultText = folderBt.SelectedPath & StringLookup.GetText(-2120331724)
             BenchmarkRunner.DiskTicks(0) = CSng(BenchmarkRunner.RunDiskTest())
             Call BenchmarkRunner.EndTest()
             If Not BenchmarkRunner.IsCancelled Then
