@@ -44,11 +44,12 @@ Public Module NativeMethods
 
     ''' <summary>
     ''' The size of the drive holding the path, in MB. The free bytes left to this user are kept in
-    ''' DiskFreeBytes.
+    ''' DiskFreeBytes. Nothing counts as the empty path, the current folder, since Mono cannot pass
+    ''' Nothing through a Declare's String.
     ''' </summary>
     Public Function getHDDSize(ByVal drive As String) As Long
         Dim total, totalFree As Long
-        GetDiskFreeSpaceExA(drive, DiskFreeBytes, total, totalFree)
+        GetDiskFreeSpaceExA(drive & "", DiskFreeBytes, total, totalFree)
         Return total \ 1048576
     End Function
 

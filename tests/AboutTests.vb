@@ -1,0 +1,11 @@
+Public Class AboutTests
+    <Fact>
+    Public Sub AboutBoxShowsTheVersionAndOkClosesIt()
+        Ui.Run(Sub()
+                   Ui.Answering(Sub() Main.AboutNovaBenchToolStripMenuItemClick(Nothing, EventArgs.Empty), DialogResult.OK)
+                   Dim about As frmAbout = novabench3.My.Forms.frmAbout
+                   Assert.False(about.Visible)
+                   Assert.Equal("Version " & Application.ProductVersion, about.Controls("lblAllTrademark").Text)
+               End Sub)
+    End Sub
+End Class
