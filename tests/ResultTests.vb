@@ -120,3 +120,27 @@ Public Class ResultTests
                End Sub)
     End Sub
 End Class
+
+Public Class CancelTests
+    ''' <summary>
+    ''' Stop in the progress window ends the run with no results tab, and gives its slot back.
+    ''' </summary>
+    <Fact>
+    Public Sub StopCancelsTheRunAndGivesItsSlotBack()
+        Ui.Run(Sub()
+                   Dim tabs As Integer = Main.tabControl.TabCount
+                   Dim slot As Integer = RunIndex
+                   Dim stopper As New System.Windows.Forms.Timer With {.Interval = 1500}
+                   AddHandler stopper.Tick, Sub()
+                                                stopper.Stop()
+                                                Application.OpenForms.OfType(Of frmTest)().First(Function(f) f.Visible).btnStop.PerformClick()
+                                            End Sub
+                   stopper.Start()
+                   Ui.Answering(Sub() Main.RunWithoutGPUTestsToolStripMenuItem.PerformClick(), DialogResult.OK, DialogResult.OK)
+                   Assert.True(IsCancelled)
+                   Assert.Equal(tabs, Main.tabControl.TabCount)
+                   Assert.Equal(slot, RunIndex)
+                   Assert.True(Main.tabControl.Enabled)
+               End Sub)
+    End Sub
+End Class
