@@ -1,7 +1,8 @@
 Partial Public Class frmAbout
 	
 	Sub BtnOkClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-		Me.Hide()
+		' Close ends the dialog as Hide does; under Mono, Hide would leave the main window disabled.
+		Me.Close()
 	End Sub
 	
 	Sub FrmAboutLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

@@ -13,10 +13,10 @@ Public Class frmGraphicsTest
         If Not BenchmarkRunner.IsCancelled Then
             MessageBox.Show(fps & " FPS", StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Sub BtnCloseClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 End Class

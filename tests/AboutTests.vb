@@ -5,7 +5,9 @@ Public Class AboutTests
                    Ui.Answering(Sub() Main.AboutNovaBenchToolStripMenuItemClick(Nothing, EventArgs.Empty), DialogResult.OK)
                    Dim about As frmAbout = novabench3.My.Forms.frmAbout
                    Assert.False(about.Visible)
-                   Assert.Equal("Version " & Application.ProductVersion, about.Controls("lblAllTrademark").Text)
+                   Assert.True(Main.Enabled)
+                   Dim version As String = GetType(frmAbout).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyInformationalVersionAttribute), False)(0).InformationalVersion
+                   Assert.Equal("Version " & version, about.Controls("lblAllTrademark").Text)
                End Sub)
     End Sub
 End Class
