@@ -17,7 +17,7 @@ fi
 
 own_display() {
     local n=99
-    while [ -e /tmp/.X11-unix/X$n ]; do n=$((n + 1)); done
+    while [ -e /tmp/.X11-unix/X$n ] || [ -e /tmp/.X$n-lock ]; do n=$((n + 1)); done
     Xvfb :$n -screen 0 1280x1024x24 >/dev/null 2>&1 &
     XVFB=$!
     trap 'kill $XVFB' EXIT
