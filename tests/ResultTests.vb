@@ -144,3 +144,24 @@ Public Class CancelTests
                End Sub)
     End Sub
 End Class
+
+Public Class UnsavedTabTests
+    ''' <summary>
+    ''' Closing a new run's tab asks first: No keeps it, Yes removes it and gives its slot back.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosingAnUnsavedTabAsksFirst()
+        Ui.Run(Sub()
+                   Dim slot As Integer = RunIndex
+                   Ui.Answering(Sub() Main.RunWithoutGPUTestsToolStripMenuItem.PerformClick(), DialogResult.OK)
+                   Dim tabs As Integer = Main.tabControl.TabCount
+                   Dim count As Integer = Ui.Messages.Count
+                   Ui.Answering(Sub() Main.butCloseClick(Nothing, EventArgs.Empty), DialogResult.No)
+                   Assert.Equal(tabs, Main.tabControl.TabCount)
+                   Ui.Answering(Sub() Main.butCloseClick(Nothing, EventArgs.Empty), DialogResult.Yes)
+                   Assert.Equal(count + 2, Ui.Messages.Count)
+                   Assert.Equal(tabs - 1, Main.tabControl.TabCount)
+                   Assert.Equal(slot, RunIndex)
+               End Sub)
+    End Sub
+End Class
