@@ -4,9 +4,9 @@ Imports BenchmarkRunner
 ''' Tests > single tests: each shows its measured figure in a message.
 ''' </summary>
 Public Class SingleTests
-    Private Shared Function Shown(ByVal handler As Action(Of Object, EventArgs)) As String
+    Private Shared Function Shown(ByVal menuItem As Action) As String
         Dim count As Integer = Ui.Messages.Count
-        Ui.Answering(Sub() handler(Nothing, EventArgs.Empty), DialogResult.OK, DialogResult.OK)
+        Ui.Answering(menuItem, DialogResult.OK, DialogResult.OK)
         Assert.Equal(count + 1, Ui.Messages.Count)
         Return Ui.Messages.Last()
     End Function
@@ -14,7 +14,7 @@ Public Class SingleTests
     <Fact>
     Public Sub IntegerOperations()
         Ui.Run(Sub()
-                   Dim message As String = Shown(AddressOf Main.IntegerOperationsToolStripMenuItemClick)
+                   Dim message As String = Shown(Sub() Main.IntegerOperationsToolStripMenuItemClick(Nothing, EventArgs.Empty))
                    Assert.True(CpuFloatTicks(0) > 0)
                    Assert.StartsWith(CStr(CpuFloatTicks(0)), message)
                End Sub)
@@ -23,7 +23,7 @@ Public Class SingleTests
     <Fact>
     Public Sub FloatingPointOperations()
         Ui.Run(Sub()
-                   Dim message As String = Shown(AddressOf Main.FloatingPointOperationsToolStripMenuItemClick)
+                   Dim message As String = Shown(Sub() Main.FloatingPointOperationsToolStripMenuItemClick(Nothing, EventArgs.Empty))
                    Assert.True(CpuIntegerTicks(0) > 0)
                    Assert.StartsWith(CStr(CpuIntegerTicks(0)), message)
                End Sub)
@@ -32,7 +32,7 @@ Public Class SingleTests
     <Fact>
     Public Sub Md5Hashing()
         Ui.Run(Sub()
-                   Dim message As String = Shown(AddressOf Main.StringEncryptionToolStripMenuItemClick)
+                   Dim message As String = Shown(Sub() Main.StringEncryptionToolStripMenuItemClick(Nothing, EventArgs.Empty))
                    Assert.True(MemoryTicks(0) > 0)
                    Assert.StartsWith(CStr(MemoryTicks(0)), message)
                End Sub)
@@ -41,9 +41,9 @@ Public Class SingleTests
     <Fact>
     Public Sub RamTransferSpeed()
         Ui.Run(Sub()
-                   Ui.Answering(Sub() Main.RAMTranferSpeedToolStripMenuItem.PerformClick(), DialogResult.OK)
+                   Dim message As String = Shown(Sub() Main.RAMTranferSpeedToolStripMenuItem.PerformClick())
                    Assert.True(CompressionTicks(0) > 0)
-                   Assert.StartsWith(CStr(CompressionTicks(0)), Ui.Messages.Last())
+                   Assert.StartsWith(CStr(CompressionTicks(0)), message)
                End Sub)
     End Sub
 
