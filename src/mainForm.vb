@@ -70,6 +70,8 @@ Partial Public Class MainForm
                     ' RunIndex follows the newest slot, so it is stepped back with each removed
                     ' run tab.
                     BenchmarkRunner.RunIndex -= 1
+                    ' Under Mono, removing the selected tab with the focus inside it throws.
+                    Me.tabControl.Focus()
                     Me.tabControl.TabPages.Remove(Tab)
                     Me.tabControl.SelectedIndex = BenchmarkRunner.RunIndex
                 Else
@@ -99,6 +101,7 @@ Partial Public Class MainForm
         ' The first command-line argument is the program path. Arguments ending in the
         ' saved-results extension (the same lookup as SaveFileDialog1.DefaultExt) are opened as
         ' result tabs.
+        BenchmarkRunner.RunIndex = 0 ' here we reset the counter for our tabpages
         Try
             For Each Str As String In Environment.GetCommandLineArgs
                 ' An argument shorter than three characters makes Substring throw. That ends the
@@ -126,7 +129,6 @@ Partial Public Class MainForm
 
         ' Take the Processors Speed here
 
-        BenchmarkRunner.RunIndex = 0 ' here we reset the counter for our tabpages
         Dim searcher As New ManagementObjectSearcher("select * from Win32_Processor")
         Dim collection As ManagementObjectCollection = searcher.Get()
 
@@ -617,6 +619,8 @@ Partial Public Class MainForm
     ''' both cases.
     ''' </summary>
     Sub butCloseClick(ByVal sender As Object, ByVal e As EventArgs)
+        ' Under Mono, removing the selected tab while the focus is on its close button throws.
+        tabControl.Focus()
         If tabControl.SelectedTab.Text = StringLookup.GetText(-2120334805) Then
             Dim rslt As Integer
             rslt = MessageBox.Show(StringLookup.GetText(-2120334829), AppInfo.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question)

@@ -22,6 +22,15 @@ Friend Module Program
         Return CType(GetType(MainForm).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), T)
     End Function
 
+    ''' <summary>
+    ''' Clicks the selected tab's close button after giving it the focus, as a mouse click does.
+    ''' </summary>
+    Public Sub ClickClose()
+        Dim close As Control = Main.tabControl.SelectedTab.Controls(StringLookup.GetText(-2120333379))
+        close.Focus()
+        CType(close, Button).PerformClick()
+    End Sub
+
     Public Function TempFolder() As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
         IO.Directory.CreateDirectory(folder)

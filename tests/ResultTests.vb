@@ -114,7 +114,7 @@ Public Class ResultTests
                    Assert.Equal(StringLookup.GetText(-2120333798) & IO.Path.GetFileName(upper), loaded.Text)
 
                    Main.tabControl.SelectedTab = loaded
-                   Ui.Answering(Sub() Main.butCloseClick(Nothing, EventArgs.Empty), DialogResult.OK)
+                   Ui.Answering(AddressOf ClickClose, DialogResult.OK)
                    Assert.Equal(count, Ui.Messages.Count)
                    Assert.Equal(tabs, Main.tabControl.TabCount)
                End Sub)
@@ -156,9 +156,9 @@ Public Class UnsavedTabTests
                    Ui.Answering(Sub() Main.RunWithoutGPUTestsToolStripMenuItem.PerformClick(), DialogResult.OK)
                    Dim tabs As Integer = Main.tabControl.TabCount
                    Dim count As Integer = Ui.Messages.Count
-                   Ui.Answering(Sub() Main.butCloseClick(Nothing, EventArgs.Empty), DialogResult.No)
+                   Ui.Answering(AddressOf ClickClose, DialogResult.No)
                    Assert.Equal(tabs, Main.tabControl.TabCount)
-                   Ui.Answering(Sub() Main.butCloseClick(Nothing, EventArgs.Empty), DialogResult.Yes)
+                   Ui.Answering(AddressOf ClickClose, DialogResult.Yes)
                    Assert.Equal(count + 2, Ui.Messages.Count)
                    Assert.Equal(tabs - 1, Main.tabControl.TabCount)
                    Assert.Equal(slot, RunIndex)
