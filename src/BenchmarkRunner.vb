@@ -42,6 +42,8 @@ Module BenchmarkRunner
     ''' </summary>
     Private nall As Boolean = False
     Private frmTest As New novabench3.frmTest
+    ''' <summary>True while BeginTest has turned desktop composition off, so EndTest turns it back on.</summary>
+    Private compositionTurnedOff As Boolean = False
 
     Public Sub RunBenchmarks(ByVal _3D As Boolean)
         ' Incremented before resizing, so this run's slot is the new last element.
@@ -97,7 +99,7 @@ Module BenchmarkRunner
         ' Renders 600 high by 800 wide, without stencil, with 4 samples and pSextests off.
         If Not IsCancelled And _3D Then GraphicsFps(RunIndex) = RunGraphicsTest(600, 800, False, 4, False)
         ' With the 3D test off the frame rate is 0, which makes GraphicsScore 0 below.
-        If Not _3D Then GraphicsFps(RunIndex) = 0
+        If Not IsCancelled And Not _3D Then GraphicsFps(RunIndex) = 0
 
         If Not IsCancelled Then DiskTicks(RunIndex) = RunDiskTest()
 
@@ -153,6 +155,7 @@ Module BenchmarkRunner
                 DesktopCompositor.DwmEnableComposition(False)
             Catch
             End Try
+            compositionTurnedOff = True
             ' The taskbar progress is set to indeterminate only when the minor version is at least
             ' 1.
             If Environment.OSVersion.Version.Minor >= 1 Then
@@ -179,8 +182,8 @@ Module BenchmarkRunner
 
         My.Forms.MainForm.Cursor = Cursors.Default
 
-        ' Turns composition on whenever it is off at this point, then clears the taskbar progress.
-        If Environment.OSVersion.Version.Major >= 6 AndAlso Not NativeMethods.IsCompositionEnabled() Then
+        ' Turns composition back on only when BeginTest turned it off, then clears the taskbar progress.
+        If Environment.OSVersion.Version.Major >= 6 AndAlso compositionTurnedOff AndAlso Not NativeMethods.IsCompositionEnabled() Then
             Try
                 DesktopCompositor.DwmEnableComposition(True)
             Catch
@@ -191,6 +194,7 @@ Module BenchmarkRunner
                 BenchTB.SetProgressState(My.Forms.MainForm.Handle.ToInt32, TaskbarLib.TBPFLAG.TBPF_NOPROGRESS)
             End If
         End If
+        compositionTurnedOff = False
 
         ' Cleared before the controls are re-enabled, so tests started from them afterwards do not
         ' write into the result arrays.
@@ -473,6 +477,12 @@ Module BenchmarkRunner
                     End If
                 End If
             End While
+        Else
+            ' Without a loaded scene the window and its render thread are released as after a run.
+            bench3d.Close()
+            playThr.Abort()
+            bench3d.unset3d()
+            bench3d.Dispose()
         End If
         Return numFrames
     End Function

@@ -126,7 +126,7 @@ Public NotInheritable Class HardwareId
         Dim moClass As New ManagementClass(managementName)
         Dim moCollection As ManagementObjectCollection = moClass.GetInstances()
         For Each oMo As ManagementObject In moCollection
-            If oMo(conditionPropertyManagementName).ToString() = StringLookup.GetString(-2120322505) AndAlso result = String.Empty Then
+            If CStr(oMo(conditionPropertyManagementName)) = StringLookup.GetString(-2120322505) AndAlso result = String.Empty Then
                 Try
                     result = oMo(resultPropertyManagementName).ToString()
                 Catch

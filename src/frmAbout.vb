@@ -6,8 +6,8 @@ Partial Public Class frmAbout
 	End Sub
 	
 	Sub FrmAboutLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-		' The version text replaces the resource text of lblAllTrademark, not lblVersion.
-		lblAllTrademark.Text = "Version " & Application.ProductVersion
+		' The version text replaces the resource text of lblVersion; lblAllTrademark keeps its own.
+		lblVersion.Text = "Version " & Application.ProductVersion
 	End Sub
     Sub LinkNBLinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkNB.LinkClicked
         Try

@@ -138,11 +138,11 @@ Partial Public Class frmGfx
 
     ' Date to day-number arithmetic in the Gregorian form, with the year term fixed at 6775 -
     ' monthShift, so skyDate.Year plays no part.
-    Dim monthShift As Integer = CInt((14 - skyDate.Month) / 12)
+    Dim monthShift As Integer = (14 - skyDate.Month) \ 12
     Dim yearValue, monthIndex As Integer
     yearValue = 6775 - monthShift
     monthIndex = skyDate.Month + (12 * monthShift) - 3
-    julianDay = CSng(skyDate.DayOfYear + (((153 * monthIndex) + 2) / 5) + (yearValue * 365) + (yearValue / 4) - (yearValue / 100) + (yearValue / 400) - 32045)
+    julianDay = CSng(skyDate.Day + (((153 * monthIndex) + 2) \ 5) + (yearValue * 365) + (yearValue \ 4) - (yearValue \ 100) + (yearValue \ 400) - 32045)
     julianDay -= 2442414.0F
     ' Moves the day number back by one hour (1/24 day).
     julianDay -= 1.0F / 24.0F

@@ -31,6 +31,8 @@ Public Class frmTest
                     Dim ico As Icon = Icon.FromHandle(hIcon)
 
                     IconImages.Images.Add(ico)
+                    ' The list keeps its own copy, so each extracted handle is released here.
+                    NativeMethods.DestroyIcon(hIcon)
                     ProcessList.Items.Add(procs(i).MainWindowTitle)
                 Catch
                 End Try
@@ -48,7 +50,6 @@ Public Class frmTest
                                        MessageBoxButtons.OKCancel, MessageBoxIcon.Warning)
             If result = DialogResult.OK Then BenchmarkRunner.RunBenchmarks(runGfx) Else Exit Sub
         Else
-            NativeMethods.DestroyIcon(hIcon)
             RefreshTimer.Enabled = True
             If firstTime = True Then
                 firstTime = False

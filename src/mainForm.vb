@@ -27,7 +27,7 @@ Partial Public Class MainForm
             txtVersion.Text = BuildInfo.g_Processor & StringLookup.GetText(-2120334768) & _
                                 BuildInfo.g_pSpeed & StringLookup.GetText(-2120334778) & _
                                 BuildInfo.g_DirectX & StringLookup.GetText(-2120334778) & _
-                                BuildInfo.RamSize & BuildInfo.measureRam & StringLookup.GetText(-2120334785) & _
+                                IIf(BuildInfo.RamSize >= 958, Math.Ceiling(BuildInfo.RamSize / 1024), BuildInfo.RamSize) & BuildInfo.measureRam & StringLookup.GetText(-2120334785) & _
                                 BuildInfo.SysName
         End If
     End Sub
@@ -45,11 +45,10 @@ Partial Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' End stops the process at once. FormClosing does not run, so the unsaved-run prompt is
-    ''' skipped.
+    ''' Closing the main window ends the program after FormClosing has offered each unsaved run.
     ''' </summary>
     Sub ExitToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles exitToolStripMenuItem.Click
-        End
+        Me.Close()
     End Sub
 
     Sub AboutNovaBenchToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles aboutNovaBenchToolStripMenuItem.Click
@@ -67,9 +66,9 @@ Partial Public Class MainForm
                 ' MessageBox.Show returns a DialogResult. Comparing it with MsgBoxResult.Yes works
                 ' because both Yes values are 6.
                 If rslt = MsgBoxResult.Yes Then
-                    ' RunIndex follows the newest slot, so it is stepped back with each removed
-                    ' run tab.
-                    BenchmarkRunner.RunIndex -= 1
+                    ' RunIndex follows the newest slot, so it is stepped back only when the newest
+                    ' tab is removed; an older tab's slot is not reused while newer tabs hold theirs.
+                    If Tab.TabIndex = BenchmarkRunner.RunIndex Then BenchmarkRunner.RunIndex -= 1
                     ' Under Mono, removing the selected tab with the focus inside it throws.
                     Me.tabControl.Focus()
                     Me.tabControl.TabPages.Remove(Tab)
@@ -102,17 +101,17 @@ Partial Public Class MainForm
         ' saved-results extension (the same lookup as SaveFileDialog1.DefaultExt) are opened as
         ' result tabs.
         BenchmarkRunner.RunIndex = 0 ' here we reset the counter for our tabpages
-        Try
-            For Each Str As String In Environment.GetCommandLineArgs
-                ' An argument shorter than three characters makes Substring throw. That ends the
-                ' loop, and the empty Catch ignores it.
+        For Each Str As String In Environment.GetCommandLineArgs
+            Try
+                ' An argument shorter than three characters makes Substring throw, and the empty
+                ' Catch passes over that argument alone.
                 If (Str.Substring(Str.Length - 3, 3).ToLower = StringLookup.GetText(-2120330502)) Then
                     ShowResults(Str)
                 End If
-            Next
-        Catch
+            Catch
 
-        End Try
+            End Try
+        Next
 
 
         ' Here we check the capabilities of the system
@@ -477,9 +476,8 @@ Partial Public Class MainForm
         End With
 
         tabControl.Controls.Add(tp)
-        ' This selects by position, so it assumes tab position equals RunIndex, with the start tab
-        ' at position 0 and each result tab after it in slot order.
-        tabControl.SelectedTab = tabControl.TabPages.Item(BenchmarkRunner.RunIndex)
+        ' Selected as itself: once an older tab has closed, positions no longer follow the slots.
+        tabControl.SelectedTab = tp
 
         ReDim Preserve resWeb(BenchmarkRunner.RunIndex)
 
@@ -616,7 +614,7 @@ Partial Public Class MainForm
     End Sub
     ''' <summary>
     ''' Unsaved runs ask before closing, while loaded results close at once. RunIndex steps back in
-    ''' both cases.
+    ''' both cases when the tab holds the newest slot.
     ''' </summary>
     Sub butCloseClick(ByVal sender As Object, ByVal e As EventArgs)
         ' Under Mono, removing the selected tab while the focus is on its close button throws.
@@ -625,12 +623,12 @@ Partial Public Class MainForm
             Dim rslt As Integer
             rslt = MessageBox.Show(StringLookup.GetText(-2120334829), AppInfo.Title, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If rslt = MsgBoxResult.Yes Then
-                BenchmarkRunner.RunIndex -= 1
+                If tabControl.SelectedTab.TabIndex = BenchmarkRunner.RunIndex Then BenchmarkRunner.RunIndex -= 1
                 Me.tabControl.TabPages.Remove(tabControl.SelectedTab)
                 tabControl.SelectedIndex = BenchmarkRunner.RunIndex
             End If
         Else
-            BenchmarkRunner.RunIndex -= 1
+            If tabControl.SelectedTab.TabIndex = BenchmarkRunner.RunIndex Then BenchmarkRunner.RunIndex -= 1
             tabControl.TabPages.Remove(tabControl.SelectedTab)
             tabControl.SelectedIndex = 0
         End If
@@ -687,20 +685,20 @@ Partial Public Class MainForm
     Sub FloatingPointOperationsToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles floatingPointOperationsToolStripMenuItem.Click
         BenchmarkRunner.IsCancelled = False
         Call BenchmarkRunner.BeginTest()
-        BenchmarkRunner.CpuIntegerTicks(0) = BenchmarkRunner.RunMathTest()
+        BenchmarkRunner.CpuFloatTicks(0) = BenchmarkRunner.RunFloatTest()
         Call BenchmarkRunner.EndTest()
         If Not BenchmarkRunner.IsCancelled Then
-            MessageBox.Show(BenchmarkRunner.CpuIntegerTicks(0) & StringLookup.GetText(-2120331571), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(BenchmarkRunner.CpuFloatTicks(0) & StringLookup.GetText(-2120331571), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
     End Sub
 
     Sub IntegerOperationsToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles integerOperationsToolStripMenuItem.Click
         BenchmarkRunner.IsCancelled = False
         Call BenchmarkRunner.BeginTest()
-        BenchmarkRunner.CpuFloatTicks(0) = BenchmarkRunner.RunFloatTest()
+        BenchmarkRunner.CpuIntegerTicks(0) = BenchmarkRunner.RunMathTest()
         Call BenchmarkRunner.EndTest()
         If Not BenchmarkRunner.IsCancelled Then
-            MessageBox.Show(BenchmarkRunner.CpuFloatTicks(0) & StringLookup.GetText(-2120331611), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(BenchmarkRunner.CpuIntegerTicks(0) & StringLookup.GetText(-2120331611), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
     End Sub
     Sub StringEncryptionToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles md5hashingToolStripMenuItem.Click
@@ -714,10 +712,9 @@ Partial Public Class MainForm
     End Sub
     Sub WriteSpeedTestToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles writeSpeedTestToolStripMenuItem.Click
         folderBt.Description = StringLookup.GetText(-2120331679)
-        folderBt.ShowDialog()
-        ' An empty SelectedPath skips the disk test. The test writes under the chosen folder plus
-        ' a fixed suffix.
-        If Not folderBt.SelectedPath = String.Empty Then
+        ' A cancelled dialog or an empty SelectedPath skips the disk test. The test writes under the
+        ' chosen folder plus a fixed suffix.
+        If folderBt.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Not folderBt.SelectedPath = String.Empty Then
             BenchmarkRunner.IsCancelled = False
             Call BenchmarkRunner.BeginTest()
             NativeMethods.ResultText = folderBt.SelectedPath & StringLookup.GetText(-2120331724)
@@ -798,9 +795,8 @@ Partial Public Class MainForm
     ''' </remarks>
 
     Sub OpenResultsToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles openResultsToolStripMenuItem.Click
-        openFileDialog.ShowDialog()
-        ' An empty FileName skips the load.
-        If Not openFileDialog.FileName = String.Empty Then
+        ' A cancelled dialog or an empty FileName skips the load.
+        If openFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Not openFileDialog.FileName = String.Empty Then
             ShowResults(openFileDialog.FileName)
         End If
     End Sub
@@ -948,16 +944,16 @@ Partial Public Class MainForm
 #Region "Browser Context Menu"
 
     Private Sub deCouper(ByVal sender As Object, ByVal e As EventArgs) Handles CopyToolStripMenuItem1.Click
-        ' BrowserContextMenu is shared by every result browser. The command goes to the browser at
-        ' RunIndex.
-        resWeb(BenchmarkRunner.RunIndex).Document.ExecCommand(StringLookup.GetText(-2120332036), True, Nothing)
+        ' BrowserContextMenu is shared by every result browser. The command goes to the browser of
+        ' the selected tab, whose TabIndex is its slot.
+        resWeb(tabControl.SelectedTab.TabIndex).Document.ExecCommand(StringLookup.GetText(-2120332036), True, Nothing)
     End Sub
 
     Private Sub printBrowser(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripMenu.Click
         ' The print dialog opens unless the tab title both equals the first lookup text and
         ' contains the second.
         If Not (tabControl.SelectedTab.Text = StringLookup.GetText(-2120332045)) Or Not tabControl.SelectedTab.Text.Contains(StringLookup.GetText(-2120332064)) Then
-            resWeb(BenchmarkRunner.RunIndex).ShowPrintDialog()
+            resWeb(tabControl.SelectedTab.TabIndex).ShowPrintDialog()
         End If
 
     End Sub

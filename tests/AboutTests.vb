@@ -7,7 +7,7 @@ Public Class AboutTests
                    Assert.False(about.Visible)
                    Assert.True(Main.Enabled)
                    Dim version As String = GetType(frmAbout).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyInformationalVersionAttribute), False)(0).InformationalVersion
-                   Assert.Equal("Version " & version, about.Controls("lblAllTrademark").Text)
+                   Assert.Equal("Version " & version, about.Controls("lblVersion").Text)
                End Sub)
     End Sub
 End Class

@@ -93,6 +93,35 @@ Public Class ResultTests
     End Sub
 
     ''' <summary>
+    ''' Once an older results tab has closed, the next file opened takes a slot of its own: the
+    ''' newer tab's figures stay, and the new tab is the one selected.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosingAnOlderTabKeepsTheNewerTabsSlot()
+        Ui.Run(Sub()
+                   Dialog(Of OpenFileDialog)("openFileDialog").FileName = run.File
+                   Dim open As Action = Sub() Ui.Answering(Sub() Main.OpenResultsToolStripMenuItemClick(Nothing, EventArgs.Empty), DialogResult.OK)
+                   open()
+                   Dim older As TabPage = Main.tabControl.SelectedTab
+                   open()
+                   Dim newer As TabPage = Main.tabControl.SelectedTab
+                   TotalScore(newer.TabIndex) = -1
+                   Main.tabControl.SelectedTab = older
+                   ClickClose()
+                   open()
+                   Dim opened As TabPage = Main.tabControl.SelectedTab
+                   Assert.NotSame(newer, opened)
+                   Assert.NotEqual(newer.TabIndex, opened.TabIndex)
+                   Assert.Equal(-1.0F, TotalScore(newer.TabIndex))
+                   Assert.Equal(TotalScore(run.Slot), TotalScore(opened.TabIndex))
+                   For Each tab As TabPage In {opened, newer}
+                       Main.tabControl.SelectedTab = tab
+                       ClickClose()
+                   Next
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A result file named on the command line opens, whatever the case of its extension; other
     ''' names are passed over. A loaded tab then closes without asking.
     ''' </summary>
@@ -105,9 +134,6 @@ Public Class ResultTests
                    Dim count As Integer = Ui.Messages.Count
                    Dim nextInstance As MethodInfo = GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnStartupNextInstance", BindingFlags.NonPublic Or BindingFlags.Instance)
                    Dim args As New ReadOnlyCollection(Of String)({"x", IO.Path.ChangeExtension(run.File, "txt"), upper})
-                   nextInstance.Invoke(novabench3.My.Application, {New ApplicationServices.StartupNextInstanceEventArgs(args, False)})
-                   Assert.Equal(tabs, Main.tabControl.TabCount)
-                   args = New ReadOnlyCollection(Of String)({IO.Path.ChangeExtension(run.File, "txt"), upper})
                    Ui.Answering(Sub() nextInstance.Invoke(novabench3.My.Application, {New ApplicationServices.StartupNextInstanceEventArgs(args, False)}), DialogResult.OK)
                    Assert.Equal(tabs + 1, Main.tabControl.TabCount)
                    Dim loaded As TabPage = Main.tabControl.TabPages(tabs)
@@ -123,13 +149,15 @@ End Class
 
 Public Class CancelTests
     ''' <summary>
-    ''' Stop in the progress window ends the run with no results tab, and gives its slot back.
+    ''' Stop in the progress window ends the run with no results tab, and gives its slot back with
+    ''' the earlier run's frame rate untouched.
     ''' </summary>
     <Fact>
     Public Sub StopCancelsTheRunAndGivesItsSlotBack()
         Ui.Run(Sub()
                    Dim tabs As Integer = Main.tabControl.TabCount
                    Dim slot As Integer = RunIndex
+                   GraphicsFps(slot) = 60
                    Dim stopper As New System.Windows.Forms.Timer With {.Interval = 1500}
                    AddHandler stopper.Tick, Sub()
                                                 stopper.Stop()
@@ -140,6 +168,7 @@ Public Class CancelTests
                    Assert.True(IsCancelled)
                    Assert.Equal(tabs, Main.tabControl.TabCount)
                    Assert.Equal(slot, RunIndex)
+                   Assert.Equal(60, GraphicsFps(slot))
                    Assert.True(Main.tabControl.Enabled)
                End Sub)
     End Sub
@@ -147,7 +176,8 @@ End Class
 
 Public Class UnsavedTabTests
     ''' <summary>
-    ''' Closing a new run's tab asks first: No keeps it, Yes removes it and gives its slot back.
+    ''' Closing a new run's tab, or File > Exit, asks first: No keeps it, Yes removes it and gives
+    ''' its slot back.
     ''' </summary>
     <Fact>
     Public Sub ClosingAnUnsavedTabAsksFirst()
@@ -158,8 +188,11 @@ Public Class UnsavedTabTests
                    Dim count As Integer = Ui.Messages.Count
                    Ui.Answering(AddressOf ClickClose, DialogResult.No)
                    Assert.Equal(tabs, Main.tabControl.TabCount)
+                   Ui.Answering(Sub() Main.ExitToolStripMenuItemClick(Nothing, EventArgs.Empty), DialogResult.No)
+                   Assert.True(Main.Visible)
+                   Assert.Equal(tabs, Main.tabControl.TabCount)
                    Ui.Answering(AddressOf ClickClose, DialogResult.Yes)
-                   Assert.Equal(count + 2, Ui.Messages.Count)
+                   Assert.Equal(count + 3, Ui.Messages.Count)
                    Assert.Equal(tabs - 1, Main.tabControl.TabCount)
                    Assert.Equal(slot, RunIndex)
                End Sub)

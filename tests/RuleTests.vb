@@ -27,6 +27,25 @@ Public Class RuleTests
         Assert.InRange(BuildInfo.GetFreeHardDiskSpace("/"), root.AvailableFreeSpace / 1048576 - 64, root.AvailableFreeSpace / 1048576 + 64)
     End Sub
 
+    ''' <summary>
+    ''' The 3D sky's day number counts whole days from the 1st of January, less an hour.
+    ''' </summary>
+    <Fact>
+    Public Sub SkyDayNumberCountsDaysFromTheFirstOfJanuary()
+        Ui.Run(Sub()
+                   Dim field As Func(Of String, Reflection.FieldInfo) = Function(name) GetType(frmGfx).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   Dim gfx As New frmGfx
+                   gfx.Init3d(60, 80, False, 0, True)
+                   For Each day As Date In {New Date(2026, 5, 20), New Date(2026, 12, 16)}
+                       field("skyDate").SetValue(gfx, day)
+                       gfx.Load3d(True)
+                       Assert.Equal(day.DayOfYear - 1 - 1 / 24, CSng(field("julianDay").GetValue(gfx)), 3)
+                   Next
+                   gfx.unset3d()
+                   gfx.Dispose()
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub SunRisesAndSetsOverADay()
         Dim altitudes As New List(Of Single)

@@ -11,21 +11,26 @@ Public Class SingleTests
         Return Ui.Messages.Last()
     End Function
 
+    ''' <summary>
+    ''' Each processor item runs its own test: the figure lands in that test's slot.
+    ''' </summary>
     <Fact>
     Public Sub IntegerOperations()
         Ui.Run(Sub()
+                   CpuIntegerTicks(0) = 0
                    Dim message As String = Shown(Sub() Main.IntegerOperationsToolStripMenuItemClick(Nothing, EventArgs.Empty))
-                   Assert.True(CpuFloatTicks(0) > 0)
-                   Assert.StartsWith(CStr(CpuFloatTicks(0)), message)
+                   Assert.True(CpuIntegerTicks(0) > 0)
+                   Assert.StartsWith(CStr(CpuIntegerTicks(0)), message)
                End Sub)
     End Sub
 
     <Fact>
     Public Sub FloatingPointOperations()
         Ui.Run(Sub()
+                   CpuFloatTicks(0) = 0
                    Dim message As String = Shown(Sub() Main.FloatingPointOperationsToolStripMenuItemClick(Nothing, EventArgs.Empty))
-                   Assert.True(CpuIntegerTicks(0) > 0)
-                   Assert.StartsWith(CStr(CpuIntegerTicks(0)), message)
+                   Assert.True(CpuFloatTicks(0) > 0)
+                   Assert.StartsWith(CStr(CpuFloatTicks(0)), message)
                End Sub)
     End Sub
 
@@ -64,13 +69,18 @@ Public Class SingleTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Cancel runs nothing, also when the dialog still holds the folder of an earlier test.
+    ''' </summary>
     <Fact>
     Public Sub CancellingTheFolderDialogRunsNothing()
         Ui.Run(Sub()
-                   Dialog(Of FolderBrowserDialog)("folderBt").SelectedPath = String.Empty
-                   DiskTicks(0) = -1
-                   Ui.Answering(Sub() Main.WriteSpeedTestToolStripMenuItemClick(Nothing, EventArgs.Empty), DialogResult.Cancel, DialogResult.OK)
-                   Assert.Equal(-1, DiskTicks(0))
+                   For Each folder As String In {String.Empty, TempFolder()}
+                       Dialog(Of FolderBrowserDialog)("folderBt").SelectedPath = folder
+                       DiskTicks(0) = -1
+                       Ui.Answering(Sub() Main.WriteSpeedTestToolStripMenuItemClick(Nothing, EventArgs.Empty), DialogResult.Cancel, DialogResult.OK)
+                       Assert.Equal(-1, DiskTicks(0))
+                   Next
                End Sub)
     End Sub
 

@@ -18,19 +18,19 @@ Namespace My
 
         Protected Overrides Sub OnStartupNextInstance(ByVal eventArgs As Global.Microsoft.VisualBasic.ApplicationServices.StartupNextInstanceEventArgs)
             If eventArgs.CommandLine.Count > 0 Then
-                Try
-                    For Each fileName As String In eventArgs.CommandLine
+                For Each fileName As String In eventArgs.CommandLine
+                    Try
                         ' Matches on the last three characters, lowercased. A name under three
-                        ' characters makes Substring throw, and the empty Catch then skips every
-                        ' remaining file.
+                        ' characters makes Substring throw, and the empty Catch then skips that file
+                        ' alone.
                         If fileName.Substring(fileName.Length - 3, 3).ToLower() = StringLookup.GetString(-2120330502) Then
                             My.Forms.MainForm.ShowResults(fileName)
                             ' Moves to the tab after the current one once the results are loaded.
                             My.Forms.MainForm.tabControl.SelectTab(My.Forms.MainForm.tabControl.SelectedIndex + 1)
                         End If
-                    Next
-                Catch ex As Exception
-                End Try
+                    Catch ex As Exception
+                    End Try
+                Next
             End If
             MyBase.OnStartupNextInstance(eventArgs)
         End Sub
