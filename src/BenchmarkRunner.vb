@@ -14,11 +14,11 @@ Module BenchmarkRunner
     Public CpuIntegerCodes(1) As String
     Public CpuFloatTicks(1) As Long
     Public CpuFloatCodes(1) As String
-    Public MemoryTicks(1) As Long
-    Public MemoryCodes(1) As String
+    Public HashTicks(1) As Long
+    Public HashCodes(1) As String
     Public GraphicsFps(1) As Integer
-    Public CompressionTicks(1) As Single
-    Public CompressionCodes(1) As String
+    Public RamTransferTicks(1) As Single
+    Public RamTransferCodes(1) As String
     Public DiskTicks(1) As Single
     Public DiskCodes(1) As String
     Public TotalScore(1) As Single
@@ -28,13 +28,13 @@ Module BenchmarkRunner
     Public GraphicsScore(1) As Single
     Public DiskScore(1) As Single
     Public MemoryScore(1) As Single
-    Public GraphicsCodes(1) As String
-    Public GraphicsNames(1) As String
-    Public GraphicsSamples(1) As Integer
-    Public PixelShaderNames(1) As String
-    Public ShaderVersions(1) As Integer
-    Public PixelShaderCodes(1) As String
-    Public PixelSamples(1) As Integer
+    Public OsNames(1) As String
+    Public RunDates(1) As String
+    Public RamSizes(1) As Integer
+    Public ProcessorNames(1) As String
+    Public ClockSpeeds(1) As Integer
+    Public BiosNames(1) As String
+    Public FreeDiskSpaces(1) As Integer
     ''' <summary>
     ''' True only while RunBenchmarks is in progress. The Run* functions store result codes, and
     ''' BeginTest stores the report title, only when it is set, so single tests started elsewhere
@@ -58,11 +58,11 @@ Module BenchmarkRunner
         ReDim Preserve CpuFloatTicks(RunIndex)
         ReDim Preserve CpuFloatCodes(RunIndex)
 
-        ReDim Preserve MemoryTicks(RunIndex)
-        ReDim Preserve MemoryCodes(RunIndex)
+        ReDim Preserve HashTicks(RunIndex)
+        ReDim Preserve HashCodes(RunIndex)
 
-        ReDim Preserve CompressionTicks(RunIndex)
-        ReDim Preserve CompressionCodes(RunIndex)
+        ReDim Preserve RamTransferTicks(RunIndex)
+        ReDim Preserve RamTransferCodes(RunIndex)
 
         ReDim Preserve GraphicsFps(RunIndex)
         ReDim Preserve DiskTicks(RunIndex)
@@ -74,13 +74,13 @@ Module BenchmarkRunner
         ReDim Preserve GraphicsScore(RunIndex)
         ReDim Preserve DiskScore(RunIndex)
         ReDim Preserve MemoryScore(RunIndex)
-        ReDim Preserve GraphicsCodes(RunIndex)
-        ReDim Preserve GraphicsSamples(RunIndex)
-        ReDim Preserve PixelShaderNames(RunIndex)
-        ReDim Preserve ShaderVersions(RunIndex)
-        ReDim Preserve GraphicsNames(RunIndex)
-        ReDim Preserve PixelShaderCodes(RunIndex)
-        ReDim Preserve PixelSamples(RunIndex)
+        ReDim Preserve OsNames(RunIndex)
+        ReDim Preserve RamSizes(RunIndex)
+        ReDim Preserve ProcessorNames(RunIndex)
+        ReDim Preserve ClockSpeeds(RunIndex)
+        ReDim Preserve RunDates(RunIndex)
+        ReDim Preserve BiosNames(RunIndex)
+        ReDim Preserve FreeDiskSpaces(RunIndex)
 
         IsCancelled = False
         NativeMethods.ResultText = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData & StringLookup.GetString(-2120331724)
@@ -92,9 +92,9 @@ Module BenchmarkRunner
         ' DoEvents loop inside a stage, so it is the later stages that stop.
         If Not IsCancelled Then CpuIntegerTicks(RunIndex) = RunMathTest()
         If Not IsCancelled Then CpuFloatTicks(RunIndex) = RunFloatTest()
-        If Not IsCancelled Then MemoryTicks(RunIndex) = RunMemoryTest()
+        If Not IsCancelled Then HashTicks(RunIndex) = RunHashTest()
 
-        If Not IsCancelled Then CompressionTicks(RunIndex) = RunCompressionTest()
+        If Not IsCancelled Then RamTransferTicks(RunIndex) = RunRamTransferTest()
 
         ' Renders 600 high by 800 wide, without stencil, with 4 samples and pSextests off.
         If Not IsCancelled And _3D Then GraphicsFps(RunIndex) = RunGraphicsTest(600, 800, False, 4, False)
@@ -110,7 +110,7 @@ Module BenchmarkRunner
             ' Cube root of the weighted product of the three results. The leading 1.25 makes the
             ' product a Double, so large Long values do not overflow. For example, all three at
             ' 10,000,000 give an a1 of about 12,755,000 and a CPU score of 128.
-            Dim a1 As Double = System.Math.Round(System.Math.Pow((1.25 * CpuIntegerTicks(RunIndex) * CpuFloatTicks(RunIndex) * (1.66 * MemoryTicks(RunIndex))), 1.0 / 3.0), 0)
+            Dim a1 As Double = System.Math.Round(System.Math.Pow((1.25 * CpuIntegerTicks(RunIndex) * CpuFloatTicks(RunIndex) * (1.66 * HashTicks(RunIndex))), 1.0 / 3.0), 0)
             CpuScore(RunIndex) = System.Math.Round(a1 / 100000, 0)
 
             ' 100 fps gives 0.19 × 100^1.09 ≈ 28.8, rounded to 29. 0 fps gives 0.
@@ -125,9 +125,9 @@ Module BenchmarkRunner
             ' threshold, 1000 MB and a RAM transfer result of 4000 give -103 + 25 × 6.908 + 20 ≈ 89.7,
             ' rounded to 90.
             If BuildInfo.RamSize < 2500 Then
-                MemoryScore(RunIndex) = System.Math.Round(-103.0 + 25.0 * System.Math.Log(BuildInfo.RamSize) + CompressionTicks(RunIndex) / 200, 0)
+                MemoryScore(RunIndex) = System.Math.Round(-103.0 + 25.0 * System.Math.Log(BuildInfo.RamSize) + RamTransferTicks(RunIndex) / 200, 0)
             Else
-                MemoryScore(RunIndex) = System.Math.Round(-405.0 + 60.0 * System.Math.Log(BuildInfo.RamSize) + CompressionTicks(RunIndex) / 200, 0)
+                MemoryScore(RunIndex) = System.Math.Round(-405.0 + 60.0 * System.Math.Log(BuildInfo.RamSize) + RamTransferTicks(RunIndex) / 200, 0)
             End If
 
             TotalScore(RunIndex) = CpuScore(RunIndex) + GraphicsScore(RunIndex) + DiskScore(RunIndex) + MemoryScore(RunIndex)
@@ -299,7 +299,7 @@ Module BenchmarkRunner
     ''' Same protocol as RunMathTest, except that the result is not multiplied by the processor
     ''' count and tmrMain is not started.
     ''' </summary>
-    Public Function RunMemoryTest() As Integer
+    Public Function RunHashTest() As Integer
         frmTest.progress.Value = 0
         NativeMethods.SetWindowPos(frmTest.Handle.ToInt32, 0, (Screen.PrimaryScreen.Bounds.Width - frmTest.Width) / 2, (Screen.PrimaryScreen.Bounds.Height - frmTest.Height) / 2, 0, 0, 1)
 
@@ -316,7 +316,7 @@ Module BenchmarkRunner
 
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.MemoryThread)
+        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.HashThread)
         x.IsBackground = True
         x.Start()
 
@@ -326,7 +326,7 @@ Module BenchmarkRunner
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 x.Abort()
                 If nall Then
-                    MemoryCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
+                    HashCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
                 Dim tempStr As String = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) + 4)
                 Return CInt(tempStr.Substring(0, tempStr.Length - 11))
@@ -377,7 +377,7 @@ Module BenchmarkRunner
     ''' The result is a Double but is stored in a Single array. The bar shows a marquee while the
     ''' worker runs, and tmrProg is not restarted here.
     ''' </summary>
-    Public Function RunCompressionTest() As Double
+    Public Function RunRamTransferTest() As Double
         frmTest.progress.Value = 0
         NativeMethods.SetWindowPos(frmTest.Handle.ToInt32, 0, (Screen.PrimaryScreen.Bounds.Width - frmTest.Width) / 2, (Screen.PrimaryScreen.Bounds.Height - frmTest.Height) / 2, 0, 0, 1)
 
@@ -391,7 +391,7 @@ Module BenchmarkRunner
 
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.CompressionThread)
+        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.RamTransferThread)
         x.IsBackground = True
         x.Start()
 
@@ -403,7 +403,7 @@ Module BenchmarkRunner
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 x.Abort()
                 If nall Then
-                    CompressionCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
+                    RamTransferCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
                 Dim tempStr As String = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) + 4)
                 Return CDbl(tempStr.Substring(0, tempStr.Length - 11))

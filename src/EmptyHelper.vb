@@ -59,7 +59,7 @@ Public NotInheritable Class EmptyHelper
     ''' MD5 hashes of a 64-byte block, each round hashing the previous result into it, for two
     ''' seconds. Reports hashes per second.
     ''' </summary>
-    Public Shared Sub MemoryThread()
+    Public Shared Sub HashThread()
         Dim block(63) As Byte
         Dim hashes As Long = 0
         Using hasher As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
@@ -75,7 +75,7 @@ Public NotInheritable Class EmptyHelper
     ''' <summary>
     ''' RAM transfer speed: copies a 32 MB block in memory for two seconds. Reports MB per second.
     ''' </summary>
-    Public Shared Sub CompressionThread()
+    Public Shared Sub RamTransferThread()
         Dim source(32 * 1048576 - 1) As Byte, target(32 * 1048576 - 1) As Byte
         Dim copied As Long = 0
         Dim watch As Stopwatch = Stopwatch.StartNew()

@@ -273,10 +273,10 @@ Partial Public Class MainForm
                             BenchmarkRunner.CpuIntegerCodes(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.CpuFloatTicks(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.CpuFloatCodes(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.MemoryTicks(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.MemoryCodes(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.CompressionTicks(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.CompressionCodes(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.HashTicks(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.HashCodes(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.RamTransferTicks(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.RamTransferCodes(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.GraphicsFps(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.DiskTicks(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.DiskCodes(BenchmarkRunner.RunIndex), _
@@ -286,14 +286,14 @@ Partial Public Class MainForm
                             BenchmarkRunner.GraphicsScore(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.DiskScore(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.MemoryScore(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.GraphicsCodes(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.GraphicsSamples(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.PixelShaderNames(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.OsNames(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.RamSizes(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.ProcessorNames(BenchmarkRunner.RunIndex), _
                             BenchmarkRunner.ProcessorCounts(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.ShaderVersions(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.GraphicsNames(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.PixelShaderCodes(BenchmarkRunner.RunIndex), _
-                            BenchmarkRunner.PixelSamples(BenchmarkRunner.RunIndex)
+                            BenchmarkRunner.ClockSpeeds(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.RunDates(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.BiosNames(BenchmarkRunner.RunIndex), _
+                            BenchmarkRunner.FreeDiskSpaces(BenchmarkRunner.RunIndex)
 
 
             ''' <summary>
@@ -361,16 +361,16 @@ Partial Public Class MainForm
                 floatNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333709))(0)
                 BenchmarkRunner.CpuFloatCodes(BenchmarkRunner.RunIndex) = Doc.GetElementsByTagName(StringLookup.GetText(-2120333709))(0).Attributes(1).Value
 
-                Dim memTestNode As XmlNode
-                memTestNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333723))(0)
-                BenchmarkRunner.MemoryCodes(BenchmarkRunner.RunIndex) = Doc.GetElementsByTagName(StringLookup.GetText(-2120333723))(0).Attributes(1).Value
+                Dim hashNode As XmlNode
+                hashNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333723))(0)
+                BenchmarkRunner.HashCodes(BenchmarkRunner.RunIndex) = Doc.GetElementsByTagName(StringLookup.GetText(-2120333723))(0).Attributes(1).Value
 
                 Dim fpsNode As XmlNode
                 fpsNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333742))(0)
 
-                Dim compNode As XmlNode
-                compNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333758))(0)
-                BenchmarkRunner.CompressionCodes(BenchmarkRunner.RunIndex) = Doc.GetElementsByTagName(StringLookup.GetText(-2120333758))(0).Attributes(1).Value
+                Dim ramTransferNode As XmlNode
+                ramTransferNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333758))(0)
+                BenchmarkRunner.RamTransferCodes(BenchmarkRunner.RunIndex) = Doc.GetElementsByTagName(StringLookup.GetText(-2120333758))(0).Attributes(1).Value
 
                 Dim diskTestNode As XmlNode
                 diskTestNode = Doc.GetElementsByTagName(StringLookup.GetText(-2120333769))(0)
@@ -397,9 +397,9 @@ Partial Public Class MainForm
                     BuildInfo.makeChecksumFromVariable(biosNode.InnerText) = biosNode.Attributes(0).Value And _
                     BuildInfo.makeChecksumFromVariable(intNode.InnerText) = intNode.Attributes(0).Value And _
                     BuildInfo.makeChecksumFromVariable(floatNode.InnerText) = floatNode.Attributes(0).Value And _
-                    BuildInfo.makeChecksumFromVariable(memTestNode.InnerText) = memTestNode.Attributes(0).Value And _
+                    BuildInfo.makeChecksumFromVariable(hashNode.InnerText) = hashNode.Attributes(0).Value And _
                     BuildInfo.makeChecksumFromVariable(fpsNode.InnerText) = fpsNode.Attributes(0).Value And _
-                    BuildInfo.makeChecksumFromVariable(compNode.InnerText) = compNode.Attributes(0).Value And _
+                    BuildInfo.makeChecksumFromVariable(ramTransferNode.InnerText) = ramTransferNode.Attributes(0).Value And _
                     BuildInfo.makeChecksumFromVariable(diskTestNode.InnerText) = diskTestNode.Attributes(0).Value And _
                     BuildInfo.makeChecksumFromVariable(freeNode.InnerText) = freeNode.Attributes(0).Value) Then
 
@@ -412,23 +412,19 @@ Partial Public Class MainForm
                     BenchmarkRunner.GraphicsScore(BenchmarkRunner.RunIndex) = CSng(gfxNode.InnerText)
                     BenchmarkRunner.DiskScore(BenchmarkRunner.RunIndex) = CSng(diskNode.InnerText)
                     BenchmarkRunner.MemoryScore(BenchmarkRunner.RunIndex) = CSng(memNode.InnerText)
-                    ' The report slots are reused for system fields: GraphicsNames holds the date
-                    ' text, GraphicsCodes the OS, PixelShaderNames the processor, ShaderVersions
-                    ' the clock, GraphicsSamples the RAM in MB, PixelShaderCodes the BIOS and
-                    ' PixelSamples the free disk value.
-                    BenchmarkRunner.GraphicsNames(BenchmarkRunner.RunIndex) = CStr(BuildInfo.FormatDate(CDbl(dateNode.InnerText))) ' formats date
-                    BenchmarkRunner.GraphicsCodes(BenchmarkRunner.RunIndex) = osNode.InnerText
-                    BenchmarkRunner.PixelShaderNames(BenchmarkRunner.RunIndex) = procNode.InnerText
+                    BenchmarkRunner.RunDates(BenchmarkRunner.RunIndex) = CStr(BuildInfo.FormatDate(CDbl(dateNode.InnerText))) ' formats date
+                    BenchmarkRunner.OsNames(BenchmarkRunner.RunIndex) = osNode.InnerText
+                    BenchmarkRunner.ProcessorNames(BenchmarkRunner.RunIndex) = procNode.InnerText
                     BenchmarkRunner.ProcessorCounts(BenchmarkRunner.RunIndex) = CInt(procCountNode.InnerText)
-                    BenchmarkRunner.ShaderVersions(BenchmarkRunner.RunIndex) = CInt(clockNode.InnerText)
-                    BenchmarkRunner.GraphicsSamples(BenchmarkRunner.RunIndex) = CInt(ramNode.InnerText)
-                    BenchmarkRunner.PixelShaderCodes(BenchmarkRunner.RunIndex) = biosNode.InnerText
+                    BenchmarkRunner.ClockSpeeds(BenchmarkRunner.RunIndex) = CInt(clockNode.InnerText)
+                    BenchmarkRunner.RamSizes(BenchmarkRunner.RunIndex) = CInt(ramNode.InnerText)
+                    BenchmarkRunner.BiosNames(BenchmarkRunner.RunIndex) = biosNode.InnerText
                     BenchmarkRunner.CpuIntegerTicks(BenchmarkRunner.RunIndex) = CLng(intNode.InnerText)
                     BenchmarkRunner.CpuFloatTicks(BenchmarkRunner.RunIndex) = CLng(floatNode.InnerText)
-                    BenchmarkRunner.MemoryTicks(BenchmarkRunner.RunIndex) = CLng(memTestNode.InnerText)
-                    BenchmarkRunner.CompressionTicks(BenchmarkRunner.RunIndex) = CSng(compNode.InnerText)
+                    BenchmarkRunner.HashTicks(BenchmarkRunner.RunIndex) = CLng(hashNode.InnerText)
+                    BenchmarkRunner.RamTransferTicks(BenchmarkRunner.RunIndex) = CSng(ramTransferNode.InnerText)
                     BenchmarkRunner.GraphicsFps(BenchmarkRunner.RunIndex) = CInt(fpsNode.InnerText)
-                    BenchmarkRunner.PixelSamples(BenchmarkRunner.RunIndex) = CInt(freeNode.InnerText)
+                    BenchmarkRunner.FreeDiskSpaces(BenchmarkRunner.RunIndex) = CInt(freeNode.InnerText)
                     BenchmarkRunner.DiskTicks(BenchmarkRunner.RunIndex) = CSng(diskTestNode.InnerText)
                     ' The tab title is the loaded-file prefix plus the file name. It differs from
                     ' the new-run title, so closing does not prompt and saving is refused for this
@@ -449,16 +445,16 @@ Partial Public Class MainForm
         Else
             ' A fresh run takes its system fields from the current machine and the values gathered
             ' in MainFormLoad.
-            BenchmarkRunner.GraphicsCodes(BenchmarkRunner.RunIndex) = BuildInfo.CleanText(My.Computer.Info.OSFullName.ToString)
-            BenchmarkRunner.GraphicsNames(BenchmarkRunner.RunIndex) = Date.Now
-            BenchmarkRunner.GraphicsSamples(BenchmarkRunner.RunIndex) = CType(BuildInfo.RamSize, Int32)
-            BenchmarkRunner.PixelShaderNames(BenchmarkRunner.RunIndex) = BuildInfo.g_Processor
-            BenchmarkRunner.ShaderVersions(BenchmarkRunner.RunIndex) = CType(BuildInfo.g_clockspeed, Int32)
-            BenchmarkRunner.PixelShaderCodes(BenchmarkRunner.RunIndex) = BuildInfo.SysName
+            BenchmarkRunner.OsNames(BenchmarkRunner.RunIndex) = BuildInfo.CleanText(My.Computer.Info.OSFullName.ToString)
+            BenchmarkRunner.RunDates(BenchmarkRunner.RunIndex) = Date.Now
+            BenchmarkRunner.RamSizes(BenchmarkRunner.RunIndex) = CType(BuildInfo.RamSize, Int32)
+            BenchmarkRunner.ProcessorNames(BenchmarkRunner.RunIndex) = BuildInfo.g_Processor
+            BenchmarkRunner.ClockSpeeds(BenchmarkRunner.RunIndex) = CType(BuildInfo.g_clockspeed, Int32)
+            BenchmarkRunner.BiosNames(BenchmarkRunner.RunIndex) = BuildInfo.SysName
             ' The drive root comes from the system directory, for example "C:\". Multiplying and
             ' then dividing by 100000 cancels out, so the stored value is the result divided by
             ' 1024 and rounded. For example, 512000 gives 500.
-            BenchmarkRunner.PixelSamples(BenchmarkRunner.RunIndex) = CType(Math.Round(BuildInfo.GetFreeHardDiskSpace(Strings.Left(Environment.SystemDirectory, 3)) / 1024 * 100000 / 100000, 0), Int32)
+            BenchmarkRunner.FreeDiskSpaces(BenchmarkRunner.RunIndex) = CType(Math.Round(BuildInfo.GetFreeHardDiskSpace(Strings.Left(Environment.SystemDirectory, 3)) / 1024 * 100000 / 100000, 0), Int32)
             txtFile = StringLookup.GetText(-2120334805)
 
         End If
@@ -567,21 +563,21 @@ Partial Public Class MainForm
         SW.WriteLine(StringLookup.GetText(-2120334244) & CStr(BenchmarkRunner.TotalScore(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333870))
         ' Text that can come from a loaded file goes through HtmlEncode before it enters the page.
         ' Numbers are written through CStr.
-        SW.WriteLine(WebUtility.HtmlEncode(CStr(BenchmarkRunner.GraphicsNames(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120333895))
-        SW.WriteLine(WebUtility.HtmlEncode(CStr(BenchmarkRunner.GraphicsCodes(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120333895))
-        SW.WriteLine(WebUtility.HtmlEncode(CStr(BenchmarkRunner.PixelShaderNames(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120334768) & CStr(BenchmarkRunner.ShaderVersions(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333907))
-        SW.WriteLine(StringLookup.GetText(-2120333923) & WebUtility.HtmlEncode(CStr(BenchmarkRunner.PixelShaderCodes(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120333945))
-        SW.WriteLine(StringLookup.GetText(-2120333964) & CStr(BenchmarkRunner.GraphicsSamples(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333977) & _
+        SW.WriteLine(WebUtility.HtmlEncode(CStr(BenchmarkRunner.RunDates(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120333895))
+        SW.WriteLine(WebUtility.HtmlEncode(CStr(BenchmarkRunner.OsNames(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120333895))
+        SW.WriteLine(WebUtility.HtmlEncode(CStr(BenchmarkRunner.ProcessorNames(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120334768) & CStr(BenchmarkRunner.ClockSpeeds(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333907))
+        SW.WriteLine(StringLookup.GetText(-2120333923) & WebUtility.HtmlEncode(CStr(BenchmarkRunner.BiosNames(BenchmarkRunner.RunIndex))) & StringLookup.GetText(-2120333945))
+        SW.WriteLine(StringLookup.GetText(-2120333964) & CStr(BenchmarkRunner.RamSizes(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333977) & _
                          CStr(BenchmarkRunner.MemoryScore(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120334007))
-        SW.WriteLine(StringLookup.GetText(-2120334029) & CStr(BenchmarkRunner.CompressionTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120334052))
+        SW.WriteLine(StringLookup.GetText(-2120334029) & CStr(BenchmarkRunner.RamTransferTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120334052))
         SW.WriteLine(StringLookup.GetText(-2120334067) & CStr(BenchmarkRunner.CpuScore(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120334007))
         SW.WriteLine(StringLookup.GetText(-2120332569) & CStr(BenchmarkRunner.CpuIntegerTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333895))
         SW.WriteLine(StringLookup.GetText(-2120332614) & CStr(BenchmarkRunner.CpuFloatTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333895))
-        SW.WriteLine(StringLookup.GetText(-2120332650) & CStr(BenchmarkRunner.MemoryTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333895))
+        SW.WriteLine(StringLookup.GetText(-2120332650) & CStr(BenchmarkRunner.HashTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333895))
         SW.WriteLine(StringLookup.GetText(-2120332688) & CStr(BenchmarkRunner.GraphicsScore(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120334007))
         SW.WriteLine(StringLookup.GetText(-2120332729) & CStr(BenchmarkRunner.GraphicsFps(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120333895))
         SW.WriteLine(StringLookup.GetText(-2120332762) & CStr(BenchmarkRunner.DiskScore(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120334007))
-        SW.WriteLine(StringLookup.GetText(-2120332291) & CStr(BenchmarkRunner.PixelSamples(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120332330))
+        SW.WriteLine(StringLookup.GetText(-2120332291) & CStr(BenchmarkRunner.FreeDiskSpaces(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120332330))
         SW.WriteLine(StringLookup.GetText(-2120332343) & CStr(BenchmarkRunner.DiskTicks(BenchmarkRunner.RunIndex)) & StringLookup.GetText(-2120332371))
         SW.WriteLine(StringLookup.GetText(-2120332383))
         SW.Close()
@@ -701,13 +697,13 @@ Partial Public Class MainForm
             MessageBox.Show(BenchmarkRunner.CpuIntegerTicks(0) & StringLookup.GetText(-2120331611), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
     End Sub
-    Sub StringEncryptionToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles md5hashingToolStripMenuItem.Click
+    Sub Md5HashingToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles md5hashingToolStripMenuItem.Click
         BenchmarkRunner.IsCancelled = False
         Call BenchmarkRunner.BeginTest()
-        BenchmarkRunner.MemoryTicks(0) = BenchmarkRunner.RunMemoryTest()
+        BenchmarkRunner.HashTicks(0) = BenchmarkRunner.RunHashTest()
         Call BenchmarkRunner.EndTest()
         If Not BenchmarkRunner.IsCancelled Then
-            MessageBox.Show(BenchmarkRunner.MemoryTicks(0) & StringLookup.GetText(-2120331646), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(BenchmarkRunner.HashTicks(0) & StringLookup.GetText(-2120331646), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
     End Sub
     Sub WriteSpeedTestToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles writeSpeedTestToolStripMenuItem.Click
@@ -777,9 +773,9 @@ Partial Public Class MainForm
         Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333679), BuildInfo.SysName, XDocument)) 'String Data type
         Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333693), CStr(BenchmarkRunner.CpuIntegerTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.CpuIntegerCodes(tabControl.SelectedTab.TabIndex), XDocument))
         Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333709), CStr(BenchmarkRunner.CpuFloatTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.CpuFloatCodes(tabControl.SelectedTab.TabIndex), XDocument))
-        Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333723), CStr(BenchmarkRunner.MemoryTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.MemoryCodes(tabControl.SelectedTab.TabIndex), XDocument))
+        Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333723), CStr(BenchmarkRunner.HashTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.HashCodes(tabControl.SelectedTab.TabIndex), XDocument))
         Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333742), CStr(BenchmarkRunner.GraphicsFps(tabControl.SelectedTab.TabIndex)), XDocument))
-        Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333758), CStr(BenchmarkRunner.CompressionTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.CompressionCodes(tabControl.SelectedTab.TabIndex), XDocument))
+        Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333758), CStr(BenchmarkRunner.RamTransferTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.RamTransferCodes(tabControl.SelectedTab.TabIndex), XDocument))
         Item.AppendChild(BuildInfo.makeXMLData(StringLookup.GetText(-2120333769), CStr(BenchmarkRunner.DiskTicks(tabControl.SelectedTab.TabIndex)), BenchmarkRunner.DiskCodes(tabControl.SelectedTab.TabIndex), XDocument))
         ' As in ShowResults, the multiply and divide by 100000 cancel, leaving the value divided
         ' by 1024 and rounded.
@@ -845,10 +841,10 @@ Partial Public Class MainForm
     Private Sub RAMTranferSpeedToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles RAMTranferSpeedToolStripMenuItem.Click
         BenchmarkRunner.IsCancelled = False
         Call BenchmarkRunner.BeginTest()
-        BenchmarkRunner.CompressionTicks(0) = CSng(BenchmarkRunner.RunCompressionTest())
+        BenchmarkRunner.RamTransferTicks(0) = CSng(BenchmarkRunner.RunRamTransferTest())
         Call BenchmarkRunner.EndTest()
         If Not BenchmarkRunner.IsCancelled Then
-            MessageBox.Show(BenchmarkRunner.CompressionTicks(0) & StringLookup.GetText(-2120332371), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+            MessageBox.Show(BenchmarkRunner.RamTransferTicks(0) & StringLookup.GetText(-2120332371), StringLookup.GetText(-2120331189), MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
         End If
     End Sub
     ''' <summary>

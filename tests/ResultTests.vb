@@ -43,17 +43,17 @@ Public Class ResultTests
         Dim i As Integer = run.Slot
         Assert.Equal(StringLookup.GetText(-2120334805), run.TitleBeforeSaving)
         Assert.Equal(i, run.Tab.TabIndex)
-        Assert.True(CpuIntegerTicks(i) > 0 AndAlso CpuFloatTicks(i) > 0 AndAlso MemoryTicks(i) > 0 AndAlso CompressionTicks(i) > 0 AndAlso DiskTicks(i) > 0)
-        Dim cpu As Double = Math.Round(Math.Round(Math.Pow(1.25 * CpuIntegerTicks(i) * CpuFloatTicks(i) * 1.66 * MemoryTicks(i), 1.0 / 3.0)) / 100000)
+        Assert.True(CpuIntegerTicks(i) > 0 AndAlso CpuFloatTicks(i) > 0 AndAlso HashTicks(i) > 0 AndAlso RamTransferTicks(i) > 0 AndAlso DiskTicks(i) > 0)
+        Dim cpu As Double = Math.Round(Math.Round(Math.Pow(1.25 * CpuIntegerTicks(i) * CpuFloatTicks(i) * 1.66 * HashTicks(i), 1.0 / 3.0)) / 100000)
         Assert.Equal(CSng(cpu), CpuScore(i))
         Assert.Equal(0.0F, GraphicsScore(i))
         Dim sizeGb As Double = NativeMethods.getHDDSize(Left(Environment.SystemDirectory, 3)) / 1024
         Assert.Equal(CSng(Math.Round(Math.Sqrt(sizeGb * 0.3 * DiskTicks(i) * 0.1))), DiskScore(i))
-        Dim memory As Double = If(BuildInfo.RamSize < 2500, -103.0 + 25.0 * Math.Log(BuildInfo.RamSize), -405.0 + 60.0 * Math.Log(BuildInfo.RamSize)) + CompressionTicks(i) / 200
+        Dim memory As Double = If(BuildInfo.RamSize < 2500, -103.0 + 25.0 * Math.Log(BuildInfo.RamSize), -405.0 + 60.0 * Math.Log(BuildInfo.RamSize)) + RamTransferTicks(i) / 200
         Assert.Equal(CSng(Math.Round(memory)), MemoryScore(i))
         Assert.Equal(CpuScore(i) + GraphicsScore(i) + DiskScore(i) + MemoryScore(i), TotalScore(i))
-        Assert.Equal(BuildInfo.g_Processor, PixelShaderNames(i))
-        Assert.Equal(CInt(BuildInfo.RamSize), GraphicsSamples(i))
+        Assert.Equal(BuildInfo.g_Processor, ProcessorNames(i))
+        Assert.Equal(CInt(BuildInfo.RamSize), RamSizes(i))
         Assert.Equal(6, CpuIntegerCodes(i).Length)
     End Sub
 

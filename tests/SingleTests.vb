@@ -37,9 +37,9 @@ Public Class SingleTests
     <Fact>
     Public Sub Md5Hashing()
         Ui.Run(Sub()
-                   Dim message As String = Shown(Sub() Main.StringEncryptionToolStripMenuItemClick(Nothing, EventArgs.Empty))
-                   Assert.True(MemoryTicks(0) > 0)
-                   Assert.StartsWith(CStr(MemoryTicks(0)), message)
+                   Dim message As String = Shown(Sub() Main.Md5HashingToolStripMenuItemClick(Nothing, EventArgs.Empty))
+                   Assert.True(HashTicks(0) > 0)
+                   Assert.StartsWith(CStr(HashTicks(0)), message)
                End Sub)
     End Sub
 
@@ -47,8 +47,8 @@ Public Class SingleTests
     Public Sub RamTransferSpeed()
         Ui.Run(Sub()
                    Dim message As String = Shown(Sub() Main.RAMTranferSpeedToolStripMenuItem.PerformClick())
-                   Assert.True(CompressionTicks(0) > 0)
-                   Assert.StartsWith(CStr(CompressionTicks(0)), message)
+                   Assert.True(RamTransferTicks(0) > 0)
+                   Assert.StartsWith(CStr(RamTransferTicks(0)), message)
                End Sub)
     End Sub
 
