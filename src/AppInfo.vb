@@ -12,14 +12,14 @@ Public Module AppInfo
     ''' <summary>
     ''' The caption of the check shown before a run.
     ''' </summary>
-    Public Function ei() As String
+    Public Function CheckCaption() As String
         Return Title
     End Function
 
     ''' <summary>
     ''' frmTest's picture: a blank placeholder.
     ''' </summary>
-    Public Function mp() As Image
+    Public Function TestPicture() As Image
         Return New Bitmap(1, 1)
     End Function
 

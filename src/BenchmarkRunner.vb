@@ -40,7 +40,7 @@ Module BenchmarkRunner
     ''' BeginTest stores the report title, only when it is set, so single tests started elsewhere
     ''' leave the arrays untouched.
     ''' </summary>
-    Private nall As Boolean = False
+    Private fullRun As Boolean = False
     Private frmTest As New novabench3.frmTest
     ''' <summary>True while BeginTest has turned desktop composition off, so EndTest turns it back on.</summary>
     Private compositionTurnedOff As Boolean = False
@@ -48,7 +48,7 @@ Module BenchmarkRunner
     Public Sub RunBenchmarks(ByVal _3D As Boolean)
         ' Incremented before resizing, so this run's slot is the new last element.
         RunIndex += 1
-        nall = True
+        fullRun = True
 
         ' Preserve keeps earlier runs' results. Every array indexed by RunIndex below must be
         ' grown here, or the write for this run throws IndexOutOfRangeException.
@@ -83,9 +83,9 @@ Module BenchmarkRunner
         ReDim Preserve FreeDiskSpaces(RunIndex)
 
         IsCancelled = False
-        NativeMethods.ResultText = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData & StringLookup.GetString(-2120331724)
+        NativeMethods.DiskTestPath = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData & StringLookup.GetString(-2120331724)
         ProcessorCounts(RunIndex) = Environment.ProcessorCount
-        ' BeginTest reads nall, so nall must be set before this call.
+        ' BeginTest reads fullRun, so fullRun must be set before this call.
         BeginTest()
 
         ' Each stage is skipped once IsCancelled is set. CancelBenchmarks can run during the
@@ -96,7 +96,7 @@ Module BenchmarkRunner
 
         If Not IsCancelled Then RamTransferTicks(RunIndex) = RunRamTransferTest()
 
-        ' Renders 600 high by 800 wide, without stencil, with 4 samples and pSextests off.
+        ' Renders 600 high by 800 wide, windowed, with 4 samples and singleTest off.
         If Not IsCancelled And _3D Then GraphicsFps(RunIndex) = RunGraphicsTest(600, 800, False, 4, False)
         ' With the 3D test off the frame rate is 0, which makes GraphicsScore 0 below.
         If Not IsCancelled And Not _3D Then GraphicsFps(RunIndex) = 0
@@ -168,7 +168,7 @@ Module BenchmarkRunner
         ' Computed on every call. Only a full suite run also keeps it in ReportTitles.
         ReportTitle = HardwareId.ComputeId()
 
-        If nall Then ReportTitles(RunIndex) = ReportTitle
+        If fullRun Then ReportTitles(RunIndex) = ReportTitle
 
         frmTest.Cursor = Cursors.WaitCursor
         My.Forms.MainForm.Cursor = Cursors.WaitCursor
@@ -198,7 +198,7 @@ Module BenchmarkRunner
 
         ' Cleared before the controls are re-enabled, so tests started from them afterwards do not
         ' write into the result arrays.
-        nall = False
+        fullRun = False
 
         NativeMethods.disableControls(False, My.Forms.MainForm)
     End Sub
@@ -212,10 +212,10 @@ Module BenchmarkRunner
     Public Function RunMathTest() As Integer
         frmTest.lblCurrent.Text = StringLookup.GetString(-2120322276)
 
-        If nall Then
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322826)
+        If fullRun Then
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322826)
         Else
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322855)
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322855)
         End If
 
         frmTest.progress.Value = 0
@@ -234,7 +234,7 @@ Module BenchmarkRunner
         TestCompleted = False
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.MathThread)
+        Dim x As New System.Threading.Thread(AddressOf BenchmarkWorkers.MathThread)
         x.IsBackground = True
         x.Start()
 
@@ -244,7 +244,7 @@ Module BenchmarkRunner
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 ' The worker is aborted as soon as its result is read.
                 x.Abort()
-                If nall Then
+                If fullRun Then
                     ' The six characters starting four past the code marker.
                     CpuIntegerCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
@@ -260,10 +260,10 @@ Module BenchmarkRunner
     Public Function RunFloatTest() As Integer
         frmTest.lblCurrent.Text = StringLookup.GetString(-2120322912)
 
-        If nall Then
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322941)
+        If fullRun Then
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322941)
         Else
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322855)
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322855)
         End If
 
         frmTest.progress.Value = 0
@@ -277,7 +277,7 @@ Module BenchmarkRunner
         TestCompleted = False
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.FloatThread)
+        Dim x As New System.Threading.Thread(AddressOf BenchmarkWorkers.FloatThread)
         x.IsBackground = True
         x.Start()
 
@@ -286,7 +286,7 @@ Module BenchmarkRunner
             If ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) > -1 Then
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 x.Abort()
-                If nall Then
+                If fullRun Then
                     CpuFloatCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
                 Dim tempStr As String = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) + 4)
@@ -305,10 +305,10 @@ Module BenchmarkRunner
 
         frmTest.lblCurrent.Text = StringLookup.GetString(-2120322976)
 
-        If nall Then
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120323006)
+        If fullRun Then
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120323006)
         Else
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322855)
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322855)
         End If
 
         frmTest.tmrProg.Interval = 59
@@ -316,7 +316,7 @@ Module BenchmarkRunner
 
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.HashThread)
+        Dim x As New System.Threading.Thread(AddressOf BenchmarkWorkers.HashThread)
         x.IsBackground = True
         x.Start()
 
@@ -325,7 +325,7 @@ Module BenchmarkRunner
             If ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) > -1 Then
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 x.Abort()
-                If nall Then
+                If fullRun Then
                     HashCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
                 Dim tempStr As String = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) + 4)
@@ -347,15 +347,15 @@ Module BenchmarkRunner
 
         frmTest.lblCurrent.Text = StringLookup.GetString(-2120322680)
 
-        ' This label does not depend on nall.
-        frmTest.pnlProg.Text = StringLookup.GetString(-2120322855)
+        ' This label does not depend on fullRun.
+        frmTest.lblProgress.Text = StringLookup.GetString(-2120322855)
 
         frmTest.tmrProg.Interval = 59
         frmTest.tmrProg.Enabled = True
 
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.DiskThread)
+        Dim x As New System.Threading.Thread(AddressOf BenchmarkWorkers.DiskThread)
         x.IsBackground = True
         x.Start()
 
@@ -364,7 +364,7 @@ Module BenchmarkRunner
             If ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) > -1 Then
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 x.Abort()
-                If nall Then
+                If fullRun Then
                     DiskCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
                 Dim tempStr As String = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) + 4)
@@ -383,15 +383,15 @@ Module BenchmarkRunner
 
         frmTest.lblCurrent.Text = StringLookup.GetString(-2120322711)
 
-        If nall Then
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322747)
+        If fullRun Then
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322747)
         Else
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322855)
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322855)
         End If
 
         ProgressOutput = String.Empty
 
-        Dim x As New System.Threading.Thread(AddressOf EmptyHelper.RamTransferThread)
+        Dim x As New System.Threading.Thread(AddressOf BenchmarkWorkers.RamTransferThread)
         x.IsBackground = True
         x.Start()
 
@@ -402,7 +402,7 @@ Module BenchmarkRunner
             If ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) > -1 Then
                 frmTest.progress.Style = ProgressBarStyle.Blocks
                 x.Abort()
-                If nall Then
+                If fullRun Then
                     RamTransferCodes(RunIndex) = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322899)) + 4, 6)
                 End If
                 Dim tempStr As String = ProgressOutput.Substring(ProgressOutput.IndexOf(StringLookup.GetString(-2120322890)) + 4)
@@ -415,23 +415,23 @@ Module BenchmarkRunner
     ''' Returns the average frame rate. It returns 0 if the 3D window does not report loadSet, and a
     ''' reduced value depending on the pixel shader level the window reports.
     ''' </summary>
-    Public Function RunGraphicsTest(ByVal screenHeight As Integer, ByVal screenWidth As Integer, ByVal stencil As Boolean, ByVal samples As Integer, ByVal pSextests As Boolean) As Integer
+    Public Function RunGraphicsTest(ByVal screenHeight As Integer, ByVal screenWidth As Integer, ByVal fullScreen As Boolean, ByVal samples As Integer, ByVal singleTest As Boolean) As Integer
         frmTest.progress.Value = 0
         NativeMethods.SetWindowPos(frmTest.Handle.ToInt32, 0, (Screen.PrimaryScreen.Bounds.Width - 526), (Screen.PrimaryScreen.Bounds.Height - 231), 0, 0, 1)
 
         frmTest.lblCurrent.Text = StringLookup.GetString(-2120322782)
 
-        If nall Then
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322809)
+        If fullRun Then
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322809)
         Else
-            frmTest.pnlProg.Text = StringLookup.GetString(-2120322855)
+            frmTest.lblProgress.Text = StringLookup.GetString(-2120322855)
         End If
 
         Dim bench3d As New novabench3.frmGfx
         Dim numFrames As Integer = 0
 
         TestCompleted = False
-        bench3d.Init3d(screenHeight, screenWidth, stencil, samples, pSextests)
+        bench3d.Init3d(screenHeight, screenWidth, fullScreen, samples, singleTest)
         bench3d.Show()
         Dim playThr As New System.Threading.Thread(AddressOf bench3d.Render3d)
         playThr.IsBackground = True
@@ -451,9 +451,9 @@ Module BenchmarkRunner
                 If TestCompleted Then
                     ' The average is rounded on assignment to Integer; for example, 3000 / 50
                     ' gives 60.
-                    numFrames = bench3d.fpsAvg / bench3d.fpsLoop
+                    numFrames = bench3d.fpsTotal / bench3d.frameCount
                     ' Read before Close and Dispose release the form.
-                    Dim RndGPU As String = bench3d.gpushader
+                    Dim shaderName As String = bench3d.gpushader
                     Dim pShad As String = bench3d.pixelShader
                     bench3d.Close()
                     playThr.Abort()
@@ -466,11 +466,11 @@ Module BenchmarkRunner
 
                     ' pShad is a String, so comparing it with a number converts it to Double, and
                     ' a non-numeric value throws InvalidCastException. Level 2 halves the result.
-                    If pShad = 2 And Not pSextests Then
-                        MessageBox.Show(StringLookup.GetString(-2120330474) & RndGPU)
+                    If pShad = 2 And Not singleTest Then
+                        MessageBox.Show(StringLookup.GetString(-2120330474) & shaderName)
                         Return (numFrames / 2)
-                    ElseIf pShad = 1 Or pShad = 0 And Not pSextests Then
-                        MessageBox.Show(StringLookup.GetString(-2120330474) & RndGPU)
+                    ElseIf pShad = 1 Or pShad = 0 And Not singleTest Then
+                        MessageBox.Show(StringLookup.GetString(-2120330474) & shaderName)
                         Return 0
                     Else
                         Return numFrames

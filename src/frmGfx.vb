@@ -53,8 +53,8 @@ Partial Public Class frmGfx
 #End Region
 
   Public loadSet As Boolean
-  Public fpsAvg As Long
-  Public fpsLoop As Decimal
+  Public fpsTotal As Long
+  Public frameCount As Decimal
 
   Public gpushader As String
   Public pixelShader As Integer
@@ -310,9 +310,7 @@ Partial Public Class frmGfx
     'set position
     Dim camPos As MTV3D65.TV_3DVECTOR = camera.GetPosition()
     viewMatrix.m41 = camPos.x
-    camPos = camera.GetPosition()
     viewMatrix.m42 = camPos.y
-    camPos = camera.GetPosition()
     viewMatrix.m43 = camPos.z
 
 
@@ -473,24 +471,23 @@ Partial Public Class frmGfx
   End Sub
 
   ''' <summary>
-  ''' fpsAvg is the sum of per-frame FPS values and fpsLoop the frame count, so the mean is fpsAvg /
-  ''' fpsLoop. Any exception ends the run silently with the totals as they stand.
+  ''' fpsTotal is the sum of per-frame FPS values over frameCount frames, so the mean is fpsTotal /
+  ''' frameCount. Any exception ends the run silently with the totals as they stand.
   ''' </summary>
   Public Sub Render3d()
-    fpsAvg = 0
-    fpsLoop = 0
-    Dim camPos As MTV3D65.TV_3DVECTOR
+    fpsTotal = 0
+    frameCount = 0
     Try
       Do
-        fpsAvg += engine.GetFPS
-        fpsLoop += 1
+        fpsTotal += engine.GetFPS
+        frameCount += 1
         ' The reflection is rendered into its own surface before the screen is cleared for the
         ' main pass.
         UpdateWater()
         ' The sky clock advances 3000 times the elapsed value each frame.
         skyDate = skyDate.AddMilliseconds(engine.AccurateTimeElapsed() * 3000.0F)
         ' Zeroing y measures sun direction from ground level below the camera.
-        Dim camPosXZ As MTV3D65.TV_3DVECTOR = AssignValue(camPos, camera.GetPosition())
+        Dim camPosXZ As MTV3D65.TV_3DVECTOR = camera.GetPosition()
         camPosXZ.y = 0.0F
         UpdateSky(camPosXZ)
         engine.Clear(False)
@@ -554,12 +551,4 @@ Partial Public Class frmGfx
     Cursor.Show()
   End Sub
 #End Region
-
-  ''' <summary>
-  ''' Assigns inside an expression and returns the same value.
-  ''' </summary>
-  Private Shared Function AssignValue(Of T)(ByRef target As T, ByVal value As T) As T
-    target = value
-    Return value
-  End Function
 End Class

@@ -17,7 +17,7 @@ Partial Class frmTest
     Friend WithEvents MainColumn As System.Windows.Forms.ColumnHeader
     Friend WithEvents Picture As System.Windows.Forms.PictureBox
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
-    Friend WithEvents pnlProg As System.Windows.Forms.Label
+    Friend WithEvents lblProgress As System.Windows.Forms.Label
 
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -43,7 +43,7 @@ Partial Class frmTest
         Me.MainColumn = New System.Windows.Forms.ColumnHeader()
         Me.Picture = New System.Windows.Forms.PictureBox()
         Me.RefreshTimer = New System.Windows.Forms.Timer(Me.components)
-        Me.pnlProg = New System.Windows.Forms.Label()
+        Me.lblProgress = New System.Windows.Forms.Label()
         Me.pnlClose.SuspendLayout()
         CType(Me.Picture, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -111,7 +111,7 @@ Partial Class frmTest
         '
         'Picture
         '
-        Me.Picture.Image = AppInfo.mp()
+        Me.Picture.Image = AppInfo.TestPicture()
         resources.ApplyResources(Me.Picture, "pic")
         Me.Picture.Name = "pic"
         Me.Picture.TabStop = False
@@ -120,10 +120,10 @@ Partial Class frmTest
         '
         Me.RefreshTimer.Interval = 1000
         '
-        'pnlProg
+        'lblProgress
         '
-        resources.ApplyResources(Me.pnlProg, "lblTime")
-        Me.pnlProg.Name = "lblTime"
+        resources.ApplyResources(Me.lblProgress, "lblTime")
+        Me.lblProgress.Name = "lblTime"
         '
         'frmTest
         '
@@ -133,7 +133,7 @@ Partial Class frmTest
         Me.Controls.Add(Me.pnlClose)
         Me.Controls.Add(Me.btnStop)
         Me.Controls.Add(Me.progress)
-        Me.Controls.Add(Me.pnlProg)
+        Me.Controls.Add(Me.lblProgress)
         Me.Controls.Add(Me.lblCurrent)
         Me.Controls.Add(Me.Picture)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow

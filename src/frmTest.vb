@@ -5,8 +5,8 @@ Public Class frmTest
     Sub BtnStopClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnStop.Click
         BenchmarkRunner.CancelBenchmarks()
     End Sub
-    Sub TmrTwoTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrMain.Tick
-        ' One-shot: tmrMain fires once after 2000 ms, then disables itself.
+    Sub TmrMainTick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrMain.Tick
+        ' One-shot: tmrMain fires once after the interval the test sets, then disables itself.
         BenchmarkRunner.TestCompleted = True
         tmrMain.Enabled = False
     End Sub
@@ -46,7 +46,7 @@ Public Class frmTest
             Me.Hide()
             RefreshTimer.Enabled = False
             Dim result As System.Windows.Forms.DialogResult
-            result = MessageBox.Show("procCheck", AppInfo.ei(), _
+            result = MessageBox.Show("procCheck", AppInfo.CheckCaption(), _
                                        MessageBoxButtons.OKCancel, MessageBoxIcon.Warning)
             If result = DialogResult.OK Then BenchmarkRunner.RunBenchmarks(runGfx) Else Exit Sub
         Else
@@ -63,12 +63,12 @@ Public Class frmTest
         pnlClose.Visible = False
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectButton.Click
+    Private Sub ConnectButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ConnectButton.Click
         Me.Hide()
         RefreshTimer.Enabled = False
         BenchmarkRunner.RunBenchmarks(runGfx)
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
+    Private Sub CancelButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CancelButton.Click
         RefreshTimer.Enabled = False
         Me.Hide()
     End Sub

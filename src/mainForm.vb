@@ -116,15 +116,15 @@ Partial Public Class MainForm
 
         ' Here we check the capabilities of the system
 
-        Dim DX As CpuFeatures = New CpuFeatures
+        Dim features As CpuFeatures = New CpuFeatures
 
         ' The list is rebuilt on each load. Each entry ends with " - " except the last.
         BuildInfo.g_DirectX = String.Empty
-        If (DX.DirectX(7)) Then BuildInfo.g_DirectX += "Direct X 9 - "
-        If (DX.DirectX(3)) Then BuildInfo.g_DirectX += "Direct 3D - "
-        If (DX.DirectX(6)) Then BuildInfo.g_DirectX += "3DNow! - "
-        If (DX.DirectX(10)) Then BuildInfo.g_DirectX += "SSE - "
-        If (DX.DirectX(13)) Then BuildInfo.g_DirectX += "SSE2"
+        If (features.IsPresent(7)) Then BuildInfo.g_DirectX += "Direct X 9 - "
+        If (features.IsPresent(3)) Then BuildInfo.g_DirectX += "Direct 3D - "
+        If (features.IsPresent(6)) Then BuildInfo.g_DirectX += "3DNow! - "
+        If (features.IsPresent(10)) Then BuildInfo.g_DirectX += "SSE - "
+        If (features.IsPresent(13)) Then BuildInfo.g_DirectX += "SSE2"
 
         ' Take the Processors Speed here
 
@@ -196,20 +196,20 @@ Partial Public Class MainForm
         End If
 
         txtVersion.Text = txtVersion.Text & StringLookup.GetText(-2120334778) & BuildInfo.g_DirectX
-        Dim ramSizeMhz As Double
+        Dim ramSizeMb As Double
         ' Bytes are converted to MB, rounding up. For example, 8,589,934,592 bytes gives 8192.
-        ramSizeMhz = Math.Ceiling(My.Computer.Info.TotalPhysicalMemory / 1024 / 1024)
+        ramSizeMb = Math.Ceiling(My.Computer.Info.TotalPhysicalMemory / 1024 / 1024)
         ' From 958 MB up the display switches to GB, rounding up, so 8192 becomes 8 and 1000
         ' becomes 1. RamSize always keeps the MB figure.
-        If ramSizeMhz >= 958 Then
-            BuildInfo.RamSize = ramSizeMhz
-            ramSizeMhz = Math.Ceiling(BuildInfo.RamSize / 1024)
+        If ramSizeMb >= 958 Then
+            BuildInfo.RamSize = ramSizeMb
+            ramSizeMb = Math.Ceiling(BuildInfo.RamSize / 1024)
             BuildInfo.measureRam = StringLookup.GetText(-2120334949)
         Else
             BuildInfo.measureRam = StringLookup.GetText(-2120334960)
-            BuildInfo.RamSize = ramSizeMhz
+            BuildInfo.RamSize = ramSizeMb
         End If
-        txtVersion.Text = txtVersion.Text & StringLookup.GetText(-2120334778) & ramSizeMhz & BuildInfo.measureRam & StringLookup.GetText(-2120334967)
+        txtVersion.Text = txtVersion.Text & StringLookup.GetText(-2120334778) & ramSizeMb & BuildInfo.measureRam & StringLookup.GetText(-2120334967)
 
 
 
@@ -713,7 +713,7 @@ Partial Public Class MainForm
         If folderBt.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Not folderBt.SelectedPath = String.Empty Then
             BenchmarkRunner.IsCancelled = False
             Call BenchmarkRunner.BeginTest()
-            NativeMethods.ResultText = folderBt.SelectedPath & StringLookup.GetText(-2120331724)
+            NativeMethods.DiskTestPath = folderBt.SelectedPath & StringLookup.GetText(-2120331724)
             BenchmarkRunner.DiskTicks(0) = CSng(BenchmarkRunner.RunDiskTest())
             Call BenchmarkRunner.EndTest()
             If Not BenchmarkRunner.IsCancelled Then
@@ -921,7 +921,7 @@ Partial Public Class MainForm
         resWeb(BenchmarkRunner.RunIndex).Navigate(StringLookup.GetText(-2120331485))
     End Function
 
-    Private Sub dGraphicsBenchmarck(ByVal sender As Object, ByVal e As EventArgs) Handles DGraphicsTestToolStripMenuItem.Click
+    Private Sub DGraphicsTestToolStripMenuItemClick(ByVal sender As Object, ByVal e As EventArgs) Handles DGraphicsTestToolStripMenuItem.Click
         BenchmarkRunner.IsCancelled = False
         frmGraphicsTest.ShowDialog()
     End Sub
@@ -939,7 +939,7 @@ Partial Public Class MainForm
 
 #Region "Browser Context Menu"
 
-    Private Sub deCouper(ByVal sender As Object, ByVal e As EventArgs) Handles CopyToolStripMenuItem1.Click
+    Private Sub copyBrowser(ByVal sender As Object, ByVal e As EventArgs) Handles CopyToolStripMenuItem1.Click
         ' BrowserContextMenu is shared by every result browser. The command goes to the browser of
         ' the selected tab, whose TabIndex is its slot.
         resWeb(tabControl.SelectedTab.TabIndex).Document.ExecCommand(StringLookup.GetText(-2120332036), True, Nothing)

@@ -4,7 +4,7 @@
 ''' taken from the result's checksum, the end marker, a separator, the value and an 11-character
 ''' unit.
 ''' </summary>
-Public NotInheritable Class EmptyHelper
+Public NotInheritable Class BenchmarkWorkers
 
     Private Shared Sub Report(ByVal value As Double, ByVal unit As String)
         Dim text As String = CStr(value)
@@ -87,21 +87,21 @@ Public NotInheritable Class EmptyHelper
     End Sub
 
     ''' <summary>
-    ''' Write speed: writes 64 MB to a test file at NativeMethods.ResultText, flushed to disk, then
+    ''' Write speed: writes 64 MB to a test file at NativeMethods.DiskTestPath, flushed to disk, then
     ''' deletes it. Reports MB per second.
     ''' </summary>
     Public Shared Sub DiskThread()
         Dim block(1048575) As Byte
         Call New Random().NextBytes(block)
         Dim watch As Stopwatch = Stopwatch.StartNew()
-        Using file As New IO.FileStream(NativeMethods.ResultText, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None, 65536, IO.FileOptions.WriteThrough)
+        Using file As New IO.FileStream(NativeMethods.DiskTestPath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None, 65536, IO.FileOptions.WriteThrough)
             For i As Integer = 1 To 64
                 file.Write(block, 0, block.Length)
             Next
             file.Flush(True)
         End Using
         Dim seconds As Double = watch.Elapsed.TotalSeconds
-        IO.File.Delete(NativeMethods.ResultText)
+        IO.File.Delete(NativeMethods.DiskTestPath)
         Report(Math.Round(64 / seconds, 2), " MB per sec")
     End Sub
 End Class

@@ -37,7 +37,7 @@ Public Module NativeMethods
     Public LastPath As String
     Public LastMessage As String
     Public StatusText As String
-    Public ResultText As String
+    Public DiskTestPath As String
 
 
     Private Declare Function DwmIsCompositionEnabled Lib "dwmapi.dll" (ByRef enabled As Boolean) As Integer
@@ -91,7 +91,7 @@ End Module
 Public NotInheritable Class CpuFeatures
     Private Declare Function IsProcessorFeaturePresent Lib "Kernel32.dll" (ByVal ProcessorFeature As Integer) As Boolean
 
-    Public Function DirectX(ByVal feature As Integer) As Boolean
+    Public Function IsPresent(ByVal feature As Integer) As Boolean
         Return IsProcessorFeaturePresent(feature)
     End Function
 End Class
@@ -162,7 +162,7 @@ Public NotInheritable Class HardwareId
         End Using
     End Function
 
-    ' D.1. Get CPU Info 
+    ' Get CPU Info
     ' -------------------------------------------------------------------------------------------------
     ' Get and combine Processor Information to one string
     ' returns String Processor Information
