@@ -186,13 +186,9 @@ Public NotInheritable Class HardwareId
     ' Get and combine BaseBoard Information to one string
     ' returns String BaseBoard Information
     Private Shared Function GetBaseBoardID() As String
-        Dim result As String
-
         ' Four baseboard properties, joined in a fixed order with no separator.
-        result = String.Concat(queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322164)), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322533)), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120334441) _
+        Return String.Concat(queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322164)), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322533)), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120334441) _
         ), queryCOM(StringLookup.GetString(-2120322142), StringLookup.GetString(-2120322089)))
-
-        Return result
     End Function
 
     ' -------------------------------------------------------------------------------------------------

@@ -71,7 +71,6 @@ Partial Friend NotInheritable Class SkyModel
     End Function
 
     Public Shared Function ComputeSkyColor(ByVal turbidity As Single, ByVal theta As Single, ByVal zenith As Chromaticity, ByVal coefficients As CoefficientSet) As TV_COLOR
-        Dim color As TV_COLOR
         Dim chroma As Chromaticity
         ' Shifted 0.15 toward the horizon and capped at the same limit. Luminance is fixed at 0.5
         ' below, so only chromaticity changes the colour.
@@ -79,8 +78,7 @@ Partial Friend NotInheritable Class SkyModel
         chroma.ChromaX = Perez(coefficients.XValues, clampedTheta, zenith.ChromaX, 0.2F)
         chroma.ChromaY = Perez(coefficients.YValues, clampedTheta, zenith.ChromaY, 0.2F)
         chroma.Luminance = 0.5F
-        color = ConvertToRgb(chroma)
-        Return color
+        Return ConvertToRgb(chroma)
     End Function
 
     ''' <summary>
@@ -123,8 +121,7 @@ Partial Friend NotInheritable Class SkyModel
                 rgb(row) += values(col) * XyzToRgb(row, col)
             Next
         Next
-        Dim color As New TV_COLOR(rgb(0), rgb(1), rgb(2), 1.0F)
-        Return color
+        Return New TV_COLOR(rgb(0), rgb(1), rgb(2), 1.0F)
     End Function
 
     ''' <summary>
